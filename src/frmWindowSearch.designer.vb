@@ -1,0 +1,65 @@
+Partial Class frmWindowSearch
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents nudCapZahyoBottom As System.Windows.Forms.NumericUpDown
+    Friend WithEvents nudCapZahyoRight As System.Windows.Forms.NumericUpDown
+    Friend WithEvents nudCapZahyoLeft As System.Windows.Forms.NumericUpDown
+    Friend WithEvents cmnListMenu As System.Windows.Forms.ContextMenu
+    Friend WithEvents cmnOpenCapZahyo As System.Windows.Forms.MenuItem
+    Friend WithEvents btnCapZahyoHide As System.Windows.Forms.Button
+    Friend WithEvents btnCapZahyoShow As System.Windows.Forms.Button
+    Friend WithEvents nudTreeLevel As System.Windows.Forms.NumericUpDown
+    Friend WithEvents gbxCapZahyo As System.Windows.Forms.GroupBox
+    Friend WithEvents cbxCapZahyoMode As System.Windows.Forms.ComboBox
+    Friend WithEvents cmnOpenCapZahyo2 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
+    Friend WithEvents cmnClipboardCopy As System.Windows.Forms.MenuItem
+    Friend WithEvents pnlTop As System.Windows.Forms.Panel
+    Friend WithEvents tbcQuery As System.Windows.Forms.TabControl
+    Friend WithEvents tpMainQuery As System.Windows.Forms.TabPage
+    Friend WithEvents tpSubQuery1 As System.Windows.Forms.TabPage
+    Friend WithEvents tpSubQuery2 As System.Windows.Forms.TabPage
+    Friend WithEvents tpSubQuery3 As System.Windows.Forms.TabPage
+    Friend WithEvents spFilter As System.Windows.Forms.Splitter
+    Friend WithEvents btnHelp As System.Windows.Forms.Button
+    Friend WithEvents lblFilter As System.Windows.Forms.Label
+    Friend WithEvents lblTreeLevelComment As System.Windows.Forms.Label
+    Friend WithEvents lblTreeLevel As System.Windows.Forms.Label
+    Friend WithEvents pnlBottom As System.Windows.Forms.Panel
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents sbpAllCount As System.Windows.Forms.StatusBarPanel
+    Friend WithEvents sbpCapCount As System.Windows.Forms.StatusBarPanel
+    Friend WithEvents sbpStrCount As System.Windows.Forms.StatusBarPanel
+    Friend WithEvents tpZaihyo As System.Windows.Forms.TabPage
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents tpExQuery1 As System.Windows.Forms.TabPage
+    Friend WithEvents tpExQuery2 As System.Windows.Forms.TabPage
+    Friend WithEvents cbxOrderEx1 As System.Windows.Forms.ComboBox
+    Friend WithEvents nudBarWidthEx1 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents nudBarHeightEx1 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents cbxCompModeHeightEx1 As System.Windows.Forms.ComboBox
+    Friend WithEvents nudCompRateHeightEx1 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents chkEnableEx1 As System.Windows.Forms.CheckBox
+    Friend WithEvents nudMaxHeightEx1 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents nudUnitWidthEx1 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents nudMaxWidthEx1 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents nudUnitHeightEx1 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents btnEndColorEx1 As System.Windows.Forms.Button
+    Friend WithEvents tpEx1Option As System.Windows.Forms.TabPage
+    Friend WithEvents tpEx2Option As System.Windows.Forms.TabPage
+    Friend WithEvents chkEnableEx2 As System.Windows.Forms.CheckBox
+
+End Class
