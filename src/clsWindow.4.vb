@@ -23,6 +23,198 @@ Partial Public Class clsWindow
     Dim m_CaptureImage2 As Bitmap
     Dim m_CaptureGraphics2 As Graphics
 
+    ''' <summary>
+    ''' Keeps the bounds of every screen in m_ScreenRect.
+    ''' </summary>
+    Public Sub GetScreenInfo()
+        Dim screens() As Screen = Screen.AllScreens
+        ReDim m_ScreenRect(screens.Length - 1)
+        For i As Integer = 0 To screens.Length - 1
+            m_ScreenRect(i) = screens(i).Bounds
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Draws the row's window through PrintWindow into g at rect's size. Returns 0 on failure.
+    ''' </summary>
+    Public Function PrintWindowCapture(ByVal g As Graphics, ByVal rect As Rectangle, ByVal dr As DataRow) As Integer
+        Dim ret As Integer
+        Using bmp As New Bitmap(rect.Width, rect.Height, PixelFormat.Format32bppArgb)
+            Using bg As Graphics = Graphics.FromImage(bmp)
+                Dim hdc As IntPtr = bg.GetHdc()
+                ret = PrintWindow(New IntPtr(CInt(dr("CurrentHwnd"))), hdc, 0)
+                bg.ReleaseHdc(hdc)
+            End Using
+            If ret <> 0 Then g.DrawImageUnscaled(bmp, 0, 0)
+        End Using
+        Return ret
+    End Function
+
+    ''' <summary>
+    ''' Captures the rows marked Capture "This" or "Child" into one image and saves it to every
+    ''' target that is on: the clipboard (index 0) and the folders 1 to 3. A SaveFileName(n) the
+    ''' caller has set is written as PNG. Windows in front of the range are hidden while the screen
+    ''' is read and always brought back.
+    ''' </summary>
+    Public Sub WinCapture()
+        Dim hidden As Boolean = False
+        Try
+            WriteDebugLog("WinCapture-Start")
+            ReleaseImage()
+            MinStatusNormalized("Minimized" & ChrW(&H21D2) & "Normal")
+
+            Dim rows() As DataRow = Item.Select("Capture IN ('This','Child')", "Row ASC")
+            If rows.Length = 0 Then Exit Sub
+
+            Dim range As Rectangle = Rectangle.Empty
+            Dim bottomZOrder As Integer = 0
+            For Each dr As DataRow In rows
+                Dim ret As Integer
+                SendMessageTimeoutX(New IntPtr(CInt(dr("CurrentHwnd"))), 0, 0, 0, 0, 1000, ret)
+                If ret = 0 Then m_SendMessageTimeouts &= dr("CurrentHwnd").ToString & ","
+                If CInt(dr("TreeLevel")) = 0 Then bottomZOrder = Math.Max(bottomZOrder, CInt(dr("ZOrder")))
+                If WinCaptureParm.CapZahyoMode = CAP_ZAHYO_MODE_SOT AndAlso _
+                    Array.IndexOf(New String() {"Shell_TrayWnd", "Progman", "WorkerW", "Button"}, dr("ClassName").ToString) >= 0 Then Continue For
+                Dim r As Rectangle = Rectangle.FromLTRB(CInt(dr("Left")), CInt(dr("Top")), CInt(dr("Right")), CInt(dr("Bottom")))
+                range = If(range.IsEmpty, r, Rectangle.Union(range, r))
+            Next
+            Select Case WinCaptureParm.CapZahyoMode
+                Case CAP_ZAHYO_MODE_SOT
+                    range = Rectangle.FromLTRB(range.Left + WinCaptureParm.CapZahyoLeft, range.Top + WinCaptureParm.CapZahyoTop, _
+                                               range.Right + WinCaptureParm.CapZahyoRight, range.Bottom + WinCaptureParm.CapZahyoBottom)
+                Case CAP_ZAHYO_MODE_ZET
+                    range = Rectangle.FromLTRB(WinCaptureParm.CapZahyoLeft, WinCaptureParm.CapZahyoTop, _
+                                               WinCaptureParm.CapZahyoRight, WinCaptureParm.CapZahyoBottom)
+            End Select
+            WinCaptureParm.CaptureRange = range
+            If range.Width <= 0 OrElse range.Height <= 0 Then Exit Sub
+
+            MoveElseWindow("HIDE", range, bottomZOrder + 1)
+            hidden = True
+            ' The programs whose windows were uncovered paint them again first.
+            Application.DoEvents()
+            Threading.Thread.Sleep(200)
+
+            ' The screen is read where the range lies on a screen. Only the captured windows' own
+            ' rectangles are kept; the rest stays transparent for the background of each target.
+            m_CaptureImage = New Bitmap(range.Width, range.Height, PixelFormat.Format32bppArgb)
+            m_CaptureGraphics = Graphics.FromImage(m_CaptureImage)
+            Dim offScreen As New List(Of DataRow)
+            Using screenImage As New Bitmap(range.Width, range.Height, PixelFormat.Format32bppArgb)
+                Using sg As Graphics = Graphics.FromImage(screenImage)
+                    For Each sr As Rectangle In m_ScreenRect
+                        Dim part As Rectangle = Rectangle.Intersect(sr, range)
+                        If part.Width > 0 AndAlso part.Height > 0 Then
+                            sg.CopyFromScreen(part.Location, New Point(part.X - range.X, part.Y - range.Y), part.Size)
+                        End If
+                    Next
+                End Using
+                m_CaptureGraphics.CompositingMode = Drawing2D.CompositingMode.SourceCopy
+                For Each dr As DataRow In rows
+                    Dim r As Rectangle = Rectangle.FromLTRB(CInt(dr("Left")), CInt(dr("Top")), CInt(dr("Right")), CInt(dr("Bottom")))
+                    Dim part As Rectangle = Rectangle.Intersect(r, range)
+                    If part.Width <= 0 OrElse part.Height <= 0 Then Continue For
+                    part.Offset(-range.X, -range.Y)
+                    m_CaptureGraphics.DrawImage(screenImage, part, part, GraphicsUnit.Pixel)
+                    If Not m_ScreenRect.Any(Function(sr) sr.Contains(r)) Then offScreen.Add(dr)
+                Next
+                m_CaptureGraphics.CompositingMode = Drawing2D.CompositingMode.SourceOver
+            End Using
+
+            ' Parts of the windows outside every screen come from the windows themselves.
+            If offScreen.Count > 0 Then
+                Dim bmp(offScreen.Count) As Bitmap
+                Dim rct(offScreen.Count) As Rectangle
+                bmp(0) = m_CaptureImage
+                rct(0) = range
+                For n As Integer = 1 To offScreen.Count
+                    Dim dr As DataRow = offScreen(n - 1)
+                    rct(n) = Rectangle.FromLTRB(CInt(dr("Left")), CInt(dr("Top")), CInt(dr("Right")), CInt(dr("Bottom")))
+                    bmp(n) = New Bitmap(rct(n).Width, rct(n).Height, PixelFormat.Format32bppArgb)
+                    Using g As Graphics = Graphics.FromImage(bmp(n))
+                        PrintWindowCapture(g, rct(n), dr)
+                    End Using
+                Next
+                m_CaptureGraphics.Dispose()
+                BitmapMerge(bmp, rct, offScreen.ToArray)
+                m_CaptureGraphics = Graphics.FromImage(m_CaptureImage)
+                For n As Integer = 1 To offScreen.Count
+                    bmp(n).Dispose()
+                Next
+            End If
+
+            If WinCaptureParm.DrawMouse Then
+                WinCaptureParm.MouseIcon = GetCursorIcon(WinCaptureParm.MouseRect)
+                If WinCaptureParm.MouseIcon IsNot Nothing Then
+                    Dim hdc As IntPtr = m_CaptureGraphics.GetHdc()
+                    DrawIcon(hdc, WinCaptureParm.MouseRect.X - range.X, WinCaptureParm.MouseRect.Y - range.Y, WinCaptureParm.MouseIcon.Handle)
+                    m_CaptureGraphics.ReleaseHdc(hdc)
+                End If
+            End If
+        Finally
+            If hidden Then MoveElseWindow("RESTORE", Nothing, 9999)
+            MinStatusNormalized("Normal" & ChrW(&H21D2) & "Minimized")
+            WriteDebugLog("WinCapture-End")
+        End Try
+        If m_CaptureImage Is Nothing Then Return
+
+        For n As Integer = 0 To 3
+            Dim target As String = IIf(n = 0, "SAVE_CLIP", "SAVE_DIR" & n)
+            Dim preset As Boolean = n > 0 AndAlso Not String.IsNullOrEmpty(WinCaptureParm.SaveFileName(n))
+            If Not preset AndAlso Not (WinCaptureParm.KeyEnableSave(n) AndAlso _
+                g_config.Tables("Startup").Rows(0)(target & "_ENABLED").ToString.ToLower.Equals("true")) Then Continue For
+
+            ' The part that no captured window covers takes the target's background colour, with
+            ' its transparency in percent (100 is fully transparent).
+            Dim back As Color = Color.FromArgb(CInt(g_config.Tables("Startup").Rows(0)(target & "_BACK_COLOR")))
+            Dim alpha As Integer = CInt(255 * (100 - CInt(g_config.Tables("Startup").Rows(0)(target & "_TRANSPARENT"))) / 100)
+            Dim img As New Bitmap(m_CaptureImage.Width, m_CaptureImage.Height, PixelFormat.Format32bppArgb)
+            Dim g As Graphics = Graphics.FromImage(img)
+            g.Clear(Color.FromArgb(alpha, back))
+            g.DrawImageUnscaled(m_CaptureImage, 0, 0)
+
+            Dim savedPath As String = String.Empty
+            If n = 0 Then
+                m_CaptureImage2 = img
+                m_CaptureGraphics2 = g
+                m_CaptureFM = New MemoryStream
+                img.Save(m_CaptureFM, ImageFormat.Png)
+                m_CaptureIDO = New DataObject
+                m_CaptureIDO.SetData(DataFormats.Bitmap, True, img)
+                m_CaptureIDO.SetData("PNG", False, m_CaptureFM)
+                Clipboard.SetDataObject(m_CaptureIDO, True)
+                WinCaptureParm.SaveClipboard = True
+            Else
+                Dim format As ImageFormat = ImageFormat.Png
+                If preset Then
+                    savedPath = WinCaptureParm.SaveFileName(n)
+                    Directory.CreateDirectory(Path.GetDirectoryName(savedPath))
+                Else
+                    savedPath = MakeFileName(n, WinCaptureParm.FName, WinCaptureParm.PName)
+                    WinCaptureParm.SaveFileName(n) = savedPath
+                    Select Case CInt(g_config.Tables("Startup").Rows(0)(target & "_EXTENSION"))
+                        Case 1 : format = ImageFormat.Jpeg
+                        Case 2 : format = ImageFormat.Bmp
+                    End Select
+                End If
+                img.Save(savedPath, format)
+                g.Dispose()
+                img.Dispose()
+            End If
+
+            ' The after-save command gets the saved file's full path, quoted, after its arguments.
+            Dim cmdLine As String = g_config.Tables("Startup").Rows(0)(target & "_CMDLINE").ToString
+            If cmdLine.Length > 0 AndAlso WinCaptureParm.KeyEnableRun(n) Then
+                Dim exePath As String = String.Empty
+                Dim arg As String = String.Empty
+                DivCommandLine(cmdLine, exePath, arg)
+                If n > 0 Then arg = (arg & " """ & Path.GetFullPath(savedPath) & """").Trim
+                Process.Start(exePath, arg)
+            End If
+        Next
+    End Sub
+
+
     Public Sub AlphaMerge(ByRef bmp1 As Bitmap, capRect As Rectangle, ByRef bmp2 As Bitmap)
         Dim transparentColor As Color = Color.Transparent
         Dim bmpdata1 As BitmapData = bmp1.LockBits(New Rectangle(0, 0, bmp1.Width, bmp1.Height), Imaging.ImageLockMode.ReadWrite, PixelFormat.Format32bppArgb)

@@ -33,8 +33,7 @@ Partial Public Class clsWindow
     '***************************************************************************
     Public Function WriteStrTraceLog() As Boolean
         ' TRACE_OUTPUT is compared to "true" without regard to case. When tracing is off, nothing
-        ' is written and the function returns the default False, the same result as a failed
-        ' write.
+        ' is written and the capture goes on.
         If g_config.Tables("Startup").Rows(0).Item("TRACE_OUTPUT").ToString.ToLower.Equals("true") Then
             ' WriteEndTraceLog measures the total time from m_StartTime and reads
             ' m_SendMessageTimeouts, so this method must run first in each capture run.
@@ -49,6 +48,7 @@ Partial Public Class clsWindow
                 Return False
             End Try
         End If
+        Return True
     End Function
 
     '***************************************************************************
@@ -340,7 +340,7 @@ Partial Public Class clsWindow
                 i += 1
             Next
 
-            Dim sb As New Text.StringBuilder
+            Dim sb As New System.Text.StringBuilder
             sb.AppendFormat("Favorite         :{0}{1}", WinCaptureParm.FName, Environment.NewLine)
             sb.AppendFormat("Button           :{0}{1}", WinCaptureParm.PName, Environment.NewLine)
             sb.AppendFormat("Filter{{---}}      :{0}{1}", WinCaptureParm.Filter0, Environment.NewLine)

@@ -64,7 +64,7 @@ Partial Public Class clsWindow
         Public cbSize As Integer
         Public rcWindow As actCapture.mdlWindowAPIs.RECT
         Public rcClient As actCapture.mdlWindowAPIs.RECT
-        Public dwStyle As Long
+        Public dwStyle As Integer
         Public dwExStyle As Integer
         Public dwWindowStatus As UInteger
         Public cxWindowBorders As UInteger
@@ -80,6 +80,31 @@ Partial Public Class clsWindow
         <MarshalAs(UnmanagedType.ByValTStr, sizeconst:=260)> Public szDisplayName As String
         <MarshalAs(UnmanagedType.ByValTStr, sizeconst:=80)> Public szTypeName As String
     End Structure
+    Private Declare Function GetWindowInfo Lib "user32" (ByVal hWnd As IntPtr, ByRef pwi As WINDOWINFO) As Boolean
+    Private Declare Ansi Function SHGetFileInfo Lib "shell32" Alias "SHGetFileInfoA" (ByVal pszPath As String, ByVal dwFileAttributes As Integer, ByRef psfi As SHFILEINFO, ByVal cbFileInfo As Integer, ByVal uFlags As Integer) As IntPtr
+    Private Declare Function GetLayeredWindowAttributes Lib "user32" (ByVal hWnd As IntPtr, ByRef pcrKey As Integer, ByRef pbAlpha As Byte, ByRef pdwFlags As Integer) As Boolean
+    Private Declare Function SetLayeredWindowAttributes Lib "user32" (ByVal hWnd As IntPtr, ByVal crKey As Integer, ByVal bAlpha As Byte, ByVal dwFlags As Integer) As Boolean
+
+    Private Function SHGetFileInfoX(ByVal pszPath As String, ByVal dwFileAttributes As Integer, ByRef psfi As SHFILEINFO, ByVal cbFileInfo As Integer, ByVal uFlags As Integer) As IntPtr
+        Return SHGetFileInfo(pszPath, dwFileAttributes, psfi, cbFileInfo, uFlags)
+    End Function
+
+    ''' <summary>
+    ''' The colour key travels as a COLORREF value (&amp;H00BBGGRR) and is split into cr here.
+    ''' </summary>
+    Private Function GetLayeredWindowAttributesX(ByVal hWnd As IntPtr, ByRef cr As COLORREF, ByRef bAlpha As Byte, ByRef dwFlags As Integer) As Boolean
+        Dim key As Integer
+        If Not GetLayeredWindowAttributes(hWnd, key, bAlpha, dwFlags) Then Return False
+        cr.R = CByte(key And &HFF)
+        cr.G = CByte((key >> 8) And &HFF)
+        cr.B = CByte((key >> 16) And &HFF)
+        Return True
+    End Function
+
+    Private Function SetLayeredWindowAttributesX(ByVal hWnd As IntPtr, ByVal cr As COLORREF, ByVal bAlpha As Byte, ByVal dwFlags As Integer) As Boolean
+        Return SetLayeredWindowAttributes(hWnd, CInt(cr.R) Or (CInt(cr.G) << 8) Or (CInt(cr.B) << 16), bAlpha, dwFlags)
+    End Function
+
     Public Structure CURSORINFO
         Friend cbSize As Integer
         Friend flags As Integer

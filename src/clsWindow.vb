@@ -109,6 +109,62 @@ Partial Public Class clsWindow : Implements IDisposable
 
     End Sub
 
+    ''' <summary>
+    ''' The process that owns the window.
+    ''' </summary>
+    Public Function GetProcessId(ByVal hWnd As IntPtr) As Integer
+        Dim pid As Integer = 0
+        GetWindowThreadProcessId(hWnd, pid)
+        Return pid
+    End Function
+
+    ''' <summary>
+    ''' "Aero" while the desktop composes windows, "Classic" otherwise.
+    ''' </summary>
+    Private Sub GetWindowStyle()
+        Dim enabled As Integer = 0
+        DwmIsCompositionEnabled(enabled)
+        m_WindowStyle = IIf(enabled <> 0, "Aero", "Classic")
+    End Sub
+
+    ''' <summary>
+    ''' The cursor position and the colour of the screen under it.
+    ''' </summary>
+    Public Sub GetCursorPosColor(ByRef pt As Point, ByRef col As Color)
+        pt = Cursor.Position
+        Dim hdc As IntPtr = GetDC(IntPtr.Zero)
+        Dim ref As Integer = GetPixelX(hdc, pt.X, pt.Y)
+        ReleaseDC(IntPtr.Zero, hdc)
+        col = Color.FromArgb(ref And &HFF, (ref >> 8) And &HFF, (ref >> 16) And &HFF)
+    End Sub
+
+    ''' <summary>
+    ''' Moves and sizes the window to a rectangle in screen coordinates. A child is placed relative
+    ''' to its parent's client area. Where the window lands off the asked position, the difference
+    ''' is kept in the row's AdjustmentX/AdjustmentY and taken off the next time.
+    ''' </summary>
+    Public Sub SetWindowPosX2(ByVal hWnd As IntPtr, ByRef dr As DataRow, ByVal left As Integer, ByVal top As Integer, ByVal width As Integer, ByVal height As Integer)
+        Dim x As Integer = left
+        Dim y As Integer = top
+        If CInt(dr("TreeLevel")) > 0 Then
+            Dim info As WINDOWINFO
+            info.cbSize = Marshal.SizeOf(info)
+            GetWindowInfo(New IntPtr(CInt(dr("ParentHwnd"))), info)
+            x -= info.rcClient.Left
+            y -= info.rcClient.Top
+        End If
+        Dim adjX As Integer = IIf(Convert.IsDBNull(dr("AdjustmentX")), 0, dr("AdjustmentX"))
+        Dim adjY As Integer = IIf(Convert.IsDBNull(dr("AdjustmentY")), 0, dr("AdjustmentY"))
+        SetWindowPosX(hWnd, 0, x - adjX, y - adjY, width, height, _
+                      mdlWindowAPIs.SWP.SWP_NOZORDER Or mdlWindowAPIs.SWP.SWP_NOACTIVATE Or mdlWindowAPIs.SWP.SWP_NOOWNERZORDER)
+        Dim landed As RECT
+        If GetWindowRectX(hWnd, landed) <> 0 Then
+            dr("AdjustmentX") = adjX + landed.Left - left
+            dr("AdjustmentY") = adjY + landed.Top - top
+        End If
+    End Sub
+
+
     ' Setting windows
     Public Sub GetWindows()
 

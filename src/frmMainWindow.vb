@@ -134,7 +134,7 @@ Public Class frmMainWindow
             For ix As Integer = 0 To .Length - 1
                 Dim mi As New MenuItem
 
-                mi.Text = .Item(ix)("FavoriteId").ToString
+                mi.Text = .ElementAt(ix)("FavoriteId").ToString
                 mi.Checked = (FavoriteId = mi.Text)
                 AddHandler mi.Click, AddressOf mniCangeFavorite_Click
 

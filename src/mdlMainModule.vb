@@ -46,7 +46,7 @@ Module mdlMainModule
         ' With a zero timeout WaitOne does not wait. It returns False at once when another process
         ' already owns the mutex named APP_NAME, and this instance quits before any form is
         ' created.
-        If g_mutex.WaitOne(0, False) = False Then
+        If g_mutex.WaitOne(0, False) = False OrElse LockInstanceFile() = False Then
             System.Windows.Forms.MessageBox.Show("多重起動はできません。", String.Format("{0} Application Error!", APP_NAME), System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
             Return
         End If
@@ -71,6 +71,22 @@ Module mdlMainModule
         End If
 
     End Sub
+
+    ''' <summary>
+    ''' Under Mono a named mutex is seen by its own process only. A lock on a file in the temp
+    ''' folder, held for the program's lifetime, tells another running copy across processes.
+    ''' </summary>
+    Private m_InstanceLock As System.IO.FileStream
+
+    Private Function LockInstanceFile() As Boolean
+        m_InstanceLock = New System.IO.FileStream(System.IO.Path.Combine(System.IO.Path.GetTempPath(), APP_NAME & ".lock"), System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.ReadWrite, System.IO.FileShare.ReadWrite)
+        Try
+            m_InstanceLock.Lock(0, 1)
+            Return True
+        Catch ex As System.IO.IOException
+            Return False
+        End Try
+    End Function
 
     ''****************************************
     ''* サマリー : グローバルフォームのインスタンス化
