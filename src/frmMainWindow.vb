@@ -507,7 +507,7 @@ Public Class frmMainWindow
 
     Private Sub frmMainWindow_Closed(sender As Object, e As EventArgs) Handles MyBase.Closed
         CommEnd(0)
-        Me.Finalize()
+        mdlMainModule.Finalize()
         ' Ends the process right after CommEnd, so nothing after the form closing runs.
         Environment.Exit(0)
     End Sub
