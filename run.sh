@@ -50,6 +50,6 @@ case "${1:-start}" in
     *)
         build
         display
-        exec mono "$OUT/actCapture.exe"
+        exec mono --debug "$OUT/actCapture.exe"
         ;;
 esac

@@ -131,7 +131,7 @@ static int attrs(Window w, XWindowAttributes *a)
     return w && XGetWindowAttributes(d, w, a) && !failed;
 }
 
-/* The outer rectangle (border included) in root coordinates. */
+/* The window's geometry in root coordinates: the outer corner and the size, as X gives them. */
 static int root_rect(Window w, RECT *r)
 {
     XWindowAttributes a;
@@ -140,8 +140,8 @@ static int root_rect(Window w, RECT *r)
     if (!attrs(w, &a) || !XTranslateCoordinates(d, w, root, 0, 0, &x, &y, &child) || failed) return 0;
     r->left = x - a.border_width;
     r->top = y - a.border_width;
-    r->right = x + a.width + a.border_width;
-    r->bottom = y + a.height + a.border_width;
+    r->right = r->left + a.width;
+    r->bottom = r->top + a.height;
     return 1;
 }
 
@@ -288,8 +288,8 @@ int GetWindowInfo(void *h, WINDOWINFO *wi)
     if (ok) {
         wi->rcClient.left = wi->rcWindow.left + a.border_width;
         wi->rcClient.top = wi->rcWindow.top + a.border_width;
-        wi->rcClient.right = wi->rcWindow.right - a.border_width;
-        wi->rcClient.bottom = wi->rcWindow.bottom - a.border_width;
+        wi->rcClient.right = wi->rcClient.left + a.width;
+        wi->rcClient.bottom = wi->rcClient.top + a.height;
         wi->dwStyle = style_of(w, &a);
         wi->dwExStyle = state(w)->exstyle;
         wi->dwWindowStatus = 0;
@@ -314,8 +314,8 @@ int GetWindowPlacement(void *h, WINDOWPLACEMENT *wp)
         wp->ptMin.x = wp->ptMin.y = wp->ptMax.x = wp->ptMax.y = -1;
         wp->rcNormal.left = a.x;
         wp->rcNormal.top = a.y;
-        wp->rcNormal.right = a.x + a.width + 2 * a.border_width;
-        wp->rcNormal.bottom = a.y + a.height + 2 * a.border_width;
+        wp->rcNormal.right = a.x + a.width;
+        wp->rcNormal.bottom = a.y + a.height;
     }
     end();
     return ok;
@@ -336,8 +336,8 @@ int SetWindowPlacement(void *h, const WINDOWPLACEMENT *wp)
     Window w = resolve(h);
     int ok = attrs(w, &a);
     if (ok) {
-        int cw = wp->rcNormal.right - wp->rcNormal.left - 2 * a.border_width;
-        int ch = wp->rcNormal.bottom - wp->rcNormal.top - 2 * a.border_width;
+        int cw = wp->rcNormal.right - wp->rcNormal.left;
+        int ch = wp->rcNormal.bottom - wp->rcNormal.top;
         XMoveResizeWindow(d, w, wp->rcNormal.left, wp->rcNormal.top, cw > 0 ? cw : 1, ch > 0 ? ch : 1);
         show(w, wp->showCmd);
     }
@@ -368,8 +368,8 @@ int SetWindowPos(void *h, void *after, int x, int y, int cx, int cy, unsigned in
         intptr_t ia = (intptr_t)after;
         if (!(flags & 2)) { ch.x = x; ch.y = y; mask |= CWX | CWY; }
         if (!(flags & 1)) {
-            ch.width = cx - 2 * a.border_width > 0 ? cx - 2 * a.border_width : 1;
-            ch.height = cy - 2 * a.border_width > 0 ? cy - 2 * a.border_width : 1;
+            ch.width = cx > 0 ? cx : 1;
+            ch.height = cy > 0 ? cy : 1;
             mask |= CWWidth | CWHeight;
         }
         if (!(flags & 4)) {
@@ -626,4 +626,45 @@ void *SHGetFileInfoA(const char *path, int attr, void *info, int size, int flags
 {
     (void)path; (void)attr; (void)info; (void)size; (void)flags;
     return NULL;
+}
+
+/*
+ * Windows activates a window that is shown or brought forward by itself. On X that is a window
+ * manager's duty and none runs here: this thread answers the _NET_ACTIVE_WINDOW requests that
+ * Mono sends to the root window, so forms get their Activated event, the focus and the top place.
+ */
+static void *activator(void *arg)
+{
+    (void)arg;
+    Display *x = XOpenDisplay(NULL);
+    if (!x) return NULL;
+    Window r = DefaultRootWindow(x);
+    Atom active = XInternAtom(x, "_NET_ACTIVE_WINDOW", False);
+    XSelectInput(x, r, SubstructureNotifyMask);
+    for (;;) {
+        XEvent e;
+        XNextEvent(x, &e);
+        if (e.type != ClientMessage || e.xclient.message_type != active || e.xclient.window == r) continue;
+        long w = (long)e.xclient.window;
+        XWindowAttributes a;
+        pthread_mutex_lock(&lock);
+        XSync(x, False);
+        failed = 0;
+        old_handler = XSetErrorHandler(on_error);
+        if (XGetWindowAttributes(x, w, &a) && !failed) {
+            XChangeProperty(x, r, active, XA_WINDOW, 32, PropModeReplace, (unsigned char *)&w, 1);
+            XRaiseWindow(x, w);
+            if (a.map_state == IsViewable) XSetInputFocus(x, w, RevertToPointerRoot, CurrentTime);
+        }
+        XSync(x, False);
+        XSetErrorHandler(old_handler);
+        pthread_mutex_unlock(&lock);
+    }
+    return NULL;
+}
+
+__attribute__((constructor)) static void start_activator(void)
+{
+    pthread_t t;
+    if (pthread_create(&t, NULL, activator, NULL) == 0) pthread_detach(t);
 }

@@ -1,0 +1,36 @@
+Imports System.Reflection
+
+''' <summary>
+''' Starts the program's globals once for all tests as Main does (GlobalNew, then CommStart), with
+''' the settings in the folder that run-tests.sh gives, and starts other programs' windows.
+''' </summary>
+Friend Module TestApp
+
+    Private m_Started As Boolean
+
+    Public Sub Start()
+        If m_Started Then Return
+        m_Started = True
+        GetType(mdlMainModule).GetMethod("GlobalNew", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
+        Assert.True(CommStart())
+    End Sub
+
+    ''' <summary>
+    ''' Starts an X program and waits until its window is listed by the stand-in.
+    ''' </summary>
+    Public Function StartWindow(ByVal program As String, ByVal args As String, ByVal className As String) As Process
+        Start()
+        Dim p As Process = Process.Start(program, args)
+        For i As Integer = 1 To 100
+            g_window.GetWindowParm.TreeLevel = 0
+            g_window.GetWindows()
+            If g_window.Item.Select(String.Format("ProcessId = {0} AND ClassName = '{1}'", p.Id, className)).Length > 0 Then
+                Threading.Thread.Sleep(300)
+                Return p
+            End If
+            Threading.Thread.Sleep(100)
+        Next
+        Throw New TimeoutException(program)
+    End Function
+
+End Module
