@@ -693,7 +693,7 @@ Public Class frmMainWindow
             MessageBox.Show("保存先ディレクトリが見つかりません。", "保存先を開く", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Exit Sub
         End If
-        Process.Start(dir)
+        ShellOpen(dir)
 
     End Sub
 

@@ -137,6 +137,18 @@ Module mdlCommFunctions
     End Sub
 
     ''' <summary>
+    ''' Opens a folder or URL with the desktop's own handler. Mono on Linux does not hand such a
+    ''' target to xdg-open itself (it throws Win32Exception), so xdg-open is then started by name.
+    ''' </summary>
+    Public Sub ShellOpen(ByVal Target As String)
+        Try
+            Process.Start(Target)
+        Catch ex As System.ComponentModel.Win32Exception When Environment.OSVersion.Platform = PlatformID.Unix
+            Process.Start("xdg-open", Chr(34) & Target & Chr(34))
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' ファイル選択ダイアログの表示
     ''' </summary>
     ''' <param name="sender">処理対象パスの格納オブジェクト</param>

@@ -164,7 +164,7 @@ Module mdlCommModule
 
         ' FileName is appended as given as the last segment of the help URL, and the URL opens
         ' with the default handler.
-        Process.Start(String.Format("http://www.help-site.example/softwares/{0}/{1}", "actCapture", FileName))
+        ShellOpen(String.Format("http://www.help-site.example/softwares/{0}/{1}", "actCapture", FileName))
 
     End Sub
 
@@ -466,7 +466,7 @@ Module mdlCommModule
                                 MessageBoxIcon.Error)
 
                 ' Opens the parent folder so the user can delete the AppData folder.
-                System.Diagnostics.Process.Start(AppDataPath & "\..\")
+                ShellOpen(AppDataPath & "\..\")
                 Return False
             End If
             configPath = IO.Path.Combine(System.Windows.Forms.Application.StartupPath, configName)
