@@ -197,7 +197,9 @@ Partial Public Class clsWindow
                         Case 2 : format = ImageFormat.Bmp
                     End Select
                 End If
-                img.Save(savedPath, format)
+                Using fs As New FileStream(savedPath, FileMode.Create)
+                    img.Save(fs, format)
+                End Using
                 g.Dispose()
                 img.Dispose()
             End If

@@ -1,7 +1,7 @@
 Imports System.Reflection
 
 ''' <summary>
-''' Starts the program's globals once for all tests as Main does (GlobalNew, then CommStart), with
+''' Starts the program once for all tests as Main does (GlobalNew, CommStart, InitForm and the bar), with
 ''' the settings in the folder that run-tests.sh gives, and starts other programs' windows.
 ''' </summary>
 Friend Module TestApp
@@ -13,6 +13,25 @@ Friend Module TestApp
         m_Started = True
         GetType(mdlMainModule).GetMethod("GlobalNew", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
         Assert.True(CommStart())
+        GetType(mdlMainModule).GetMethod("InitForm", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
+        g_frmMainWindow.ActivateBefore()
+    End Sub
+
+    ''' <summary>
+    ''' Answers the next message box the program shows, from a timer that runs in its modal loop.
+    ''' </summary>
+    Public Sub AnswerMessageBox(ByVal answer As DialogResult)
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms
+                                   If f.Modal AndAlso f.GetType.Name = "MessageBoxForm" Then
+                                       t.Stop()
+                                       f.DialogResult = answer
+                                       Return
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
     End Sub
 
     ''' <summary>

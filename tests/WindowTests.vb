@@ -24,4 +24,32 @@ Public Class WindowTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub SubQueriesAreExpandedIntoTheMainFilter()
+        Start()
+        Using p As Process = StartWindow("xlogo", "-geometry 90x80+40+600", "XLogo")
+            Try
+                g_window.GetWindows()
+                Dim q() As String = {"ProcessId = {SQ1}.PROCESSID", "ProcessId = " & p.Id, "", ""}
+                Assert.Equal("PROCESSID = " & p.Id, g_window.MakeSubQueryFilter(0, q, "", "", ""))
+                Assert.Equal("<Loop!>", g_window.MakeSubQueryFilter(0, {"Left = {SQ1}.LEFT", "Left = {SQ2}.LEFT", "Left = {SQ1}.LEFT", ""}, "", "", ""))
+                Assert.Equal("<NotFound-Columns!>", g_window.MakeSubQueryFilter(0, {"Left = {SQ1}.NOSUCH", "Left = 0", "", ""}, "", "", ""))
+                Assert.Equal("CLASSNAME IN (NULL)", g_window.MakeSubQueryFilter(0, {"ClassName IN ({SQ1}.CLASSNAME)", "Left = -12345", "", ""}, "", "", ""))
+            Finally
+                p.Kill()
+            End Try
+        End Using
+    End Sub
+
+    <Theory>
+    <InlineData("Left = MAX(3,12,9)", "Left = 12")>
+    <InlineData("Left = min(3, 12)", "Left = 3")>
+    <InlineData("Title = MAX('9','10')", "Title = '9'")>
+    <InlineData("Title = 'MAX(1,2)'", "Title = 'MAX(1,2)'")>
+    Public Sub MaxAndMinAreFolded(ByVal filter As String, ByVal expected As String)
+        Dim folded As String = New clsWindow().SetReplaceFunction(filter)
+        Assert.Equal(expected.TrimEnd, folded.TrimEnd)
+        Assert.Equal(filter.Length, folded.Length)
+    End Sub
+
 End Class

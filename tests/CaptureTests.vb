@@ -1,0 +1,140 @@
+Imports System.Reflection
+
+''' <summary>
+''' Capturing from the bar (ExecCapture), the file names and the capture range.
+''' </summary>
+Public Class CaptureTests
+
+    Private Shared ReadOnly Property Startup As DataRow
+        Get
+            Return g_config.Tables("Startup").Rows(0)
+        End Get
+    End Property
+
+    Private Shared Function Device() As DataRow
+        Dim dr As DataRow = g_config.Tables("InputDevice").NewRow
+        dr("DeviceName") = "LClick"
+        dr("ActionFavorite") = "ActiveFavorite:"
+        dr("ActionButton") = "ActiveButton:"
+        dr("ActionTimer") = "OFF"
+        dr("DrawMouse") = "OFF"
+        For Each c As String In {"KeyEnableSaveClip", "KeyEnableSaveDir1", "KeyEnableSaveDir2", "KeyEnableSaveDir3", "KeyEnableRunClip", "KeyEnableRunDir1", "KeyEnableRunDir2", "KeyEnableRunDir3"}
+            dr(c) = "ON"
+        Next
+        Return dr
+    End Function
+
+    <Fact>
+    Public Sub AClickOnAButtonSavesTheWindowToAFile()
+        Using p As Process = StartWindow("xlogo", "-geometry 120x100+500+300", "XLogo")
+            Try
+                Dim fav As DataRow = g_config.Tables("Favorite").Rows(0)
+                fav("PTN0_TITLE") = "Logo"
+                fav("PTN0_FILTER") = "ClassName = 'XLogo' AND ProcessId = " & p.Id
+                Startup("SAVE_DIR1_ENABLED") = True
+                Dim expected As New Bitmap(120, 100)
+                Graphics.FromImage(expected).CopyFromScreen(500, 300, 0, 0, expected.Size)
+
+                g_frmMainWindow.ExecCapture(fav("FavoriteId").ToString, "PTN0", Device())
+
+                Dim saved As String = g_window.WinCaptureParm.SaveFileName(1)
+                Assert.StartsWith(Path.GetFullPath(Path.Combine(g_AppDataPath.Replace("\", "/"), "PNG", fav("FavoriteId").ToString & "_Logo")), Path.GetFullPath(saved))
+                Using img As New Bitmap(saved)
+                    Assert.Equal(expected.Size, img.Size)
+                    For Each pt As Point In {New Point(0, 0), New Point(60, 50), New Point(119, 99), New Point(30, 70)}
+                        Assert.Equal(expected.GetPixel(pt.X, pt.Y).ToArgb, img.GetPixel(pt.X, pt.Y).ToArgb)
+                    Next
+                End Using
+                Assert.True(g_window.WinCaptureParm.SaveClipboard)
+            Finally
+                p.Kill()
+            End Try
+        End Using
+    End Sub
+
+    Private Shared Function MakeFileName(ByVal num As Integer) As String
+        Return GetType(clsWindow).GetMethod("MakeFileName", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g_window, {num, "Fav", "Btn"})
+    End Function
+
+    <Fact>
+    Public Sub CountersAreZeroPaddedAndWrapAtTheirSize()
+        Start()
+        Startup("SAVE_DIR2_FILENAME") = "{N1}"
+        Startup("FILE_COUNTER1") = 0
+        Startup("FILE_COUNTER1_SIZE") = 3
+        Startup("FILE_COUNTER1_RESET") = "NONE"
+        Assert.EndsWith("001.JPG", MakeFileName(2))
+        Assert.EndsWith("002.JPG", MakeFileName(2))
+        Startup("FILE_COUNTER1") = 999
+        Assert.EndsWith("001.JPG", MakeFileName(2))
+    End Sub
+
+    <Theory>
+    <InlineData("DAY", -1, True)>
+    <InlineData("DAY", 0, False)>
+    <InlineData("MONTH", -40, True)>
+    <InlineData("YEAR", -400, True)>
+    <InlineData("NONE", -400, False)>
+    <InlineData("WEEK-TODAY", -1, True)>
+    <InlineData("WEEK-TOMORROW", -1, False)>
+    <InlineData("WEEK-TOMORROW", -7, True)>
+    Public Sub CountersResetWhenTheirPeriodHasPassed(ByVal reset As String, ByVal lastDays As Integer, ByVal resets As Boolean)
+        Start()
+        Dim names() As String = {"SUN", "MON", "TUE", "WED", "THU", "FRI", "SAT"}
+        reset = reset.Replace("TODAY", names(Today.DayOfWeek)).Replace("TOMORROW", names((Today.DayOfWeek + 1) Mod 7))
+        Startup("SAVE_DIR3_FILENAME") = "{N2}"
+        Startup("FILE_COUNTER2") = 5
+        Startup("FILE_COUNTER2_SIZE") = 2
+        Startup("FILE_COUNTER2_RESET") = reset
+        Startup("FILE_COUNTER2_LAST") = Today.AddDays(lastDays).ToString("yyyy/MM/dd")
+        Assert.EndsWith(If(resets, "01.BMP", "06.BMP"), MakeFileName(3))
+    End Sub
+
+    ''' <summary>
+    ''' Captures the xlogo row into a PNG through WinCapture in the given capture-area mode.
+    ''' </summary>
+    Private Shared Function CaptureTo(ByVal p As Process, ByVal mode As Integer, ByVal l As Integer, ByVal t As Integer, ByVal r As Integer, ByVal b As Integer) As Bitmap
+        g_window.GetWindowParm.TreeLevel = 0
+        g_window.GetWindows()
+        g_window.Item.Select("ProcessId = " & p.Id)(0)("Capture") = "This"
+        With g_window
+            .WinCaptureParm.CapZahyoMode = mode
+            .WinCaptureParm.CapZahyoLeft = l
+            .WinCaptureParm.CapZahyoTop = t
+            .WinCaptureParm.CapZahyoRight = r
+            .WinCaptureParm.CapZahyoBottom = b
+            .WinCaptureParm.KeyEnableSave = New Boolean(3) {}
+            .WinCaptureParm.KeyEnableRun = New Boolean(3) {}
+            .WinCaptureParm.SaveFileName = New String(3) {}
+            .WinCaptureParm.SaveFileName(1) = Path.Combine(g_AppDataPath, "Logs", "Range.png")
+        End With
+        g_window.WinCapture()
+        Dim img As Image = frmTestViewer.CreateImage(g_window.WinCaptureParm.SaveFileName(1))
+        Return New Bitmap(img)
+    End Function
+
+    <Fact>
+    Public Sub TheRangeFollowsTheCaptureAreaModeAndTheRestTakesTheBackground()
+        Using p As Process = StartWindow("xlogo", "-geometry 100x80+200+500", "XLogo")
+            Try
+                Startup("SAVE_DIR1_BACK_COLOR") = Color.Red.ToArgb
+                Startup("SAVE_DIR1_TRANSPARENT") = 60
+                Using img As Bitmap = CaptureTo(p, CAP_ZAHYO_MODE_NOT, 0, 0, 0, 0)
+                    Assert.Equal(New Rectangle(200, 500, 100, 80), g_window.WinCaptureParm.CaptureRange)
+                End Using
+                Using img As Bitmap = CaptureTo(p, CAP_ZAHYO_MODE_SOT, -10, -10, 10, 10)
+                    Assert.Equal(New Rectangle(190, 490, 120, 100), g_window.WinCaptureParm.CaptureRange)
+                    Assert.Equal(Color.FromArgb(102, Color.Red).ToArgb, img.GetPixel(5, 5).ToArgb)
+                    Assert.Equal(255, img.GetPixel(60, 50).A)
+                End Using
+                Using img As Bitmap = CaptureTo(p, CAP_ZAHYO_MODE_ZET, 150, 450, 250, 600)
+                    Assert.Equal(New Rectangle(150, 450, 100, 150), g_window.WinCaptureParm.CaptureRange)
+                    Assert.Equal(New Size(100, 150), img.Size)
+                End Using
+            Finally
+                p.Kill()
+            End Try
+        End Using
+    End Sub
+
+End Class
