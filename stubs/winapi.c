@@ -76,7 +76,7 @@ static void end(void)
 }
 
 /* What the stand-in keeps per window. */
-typedef struct { Window w; uint32_t exstyle, key, flags; unsigned char alpha, layered, minimized, faded; } State;
+typedef struct { Window w; uint32_t exstyle, key, flags; unsigned char alpha, layered, minimized; } State;
 static State states[1024];
 static int nstates;
 
@@ -326,7 +326,7 @@ static void show(Window w, int cmd)
     State *s = state(w);
     if (cmd == 0) XUnmapWindow(d, w);
     else if (cmd == 2 || cmd == 6 || cmd == 7) { s->minimized = 1; XUnmapWindow(d, w); }
-    else { s->minimized = 0; if (!s->faded) XMapWindow(d, w); }
+    else { s->minimized = 0; XMapWindow(d, w); }
 }
 
 int SetWindowPlacement(void *h, const WINDOWPLACEMENT *wp)
@@ -390,6 +390,7 @@ int SetWindowPos(void *h, void *after, int x, int y, int cx, int cy, unsigned in
     return ok && !failed;
 }
 
+/* The layered alpha is the window's _NET_WM_WINDOW_OPACITY (see the desktop thread below). */
 static void set_opacity(Window w, State *s)
 {
     Atom op = XInternAtom(d, "_NET_WM_WINDOW_OPACITY", False);
@@ -397,11 +398,6 @@ static void set_opacity(Window w, State *s)
         unsigned long v = (unsigned long)s->alpha * 0x01010101ul;
         XChangeProperty(d, w, op, XA_CARDINAL, 32, PropModeReplace, (unsigned char *)&v, 1);
     } else XDeleteProperty(d, w, op);
-    /* No compositor draws partial opacity: a fully transparent window is taken off the screen. */
-    int fade = (s->exstyle & WS_EX_LAYERED) && s->layered && (s->flags & LWA_ALPHA) && s->alpha == 0;
-    if (fade && !s->faded) XUnmapWindow(d, w);
-    if (!fade && s->faded && !s->minimized) XMapWindow(d, w);
-    s->faded = fade;
 }
 
 int GetWindowLongA(void *h, int index)
@@ -629,32 +625,71 @@ void *SHGetFileInfoA(const char *path, int attr, void *info, int size, int flags
 }
 
 /*
- * Windows activates a window that is shown or brought forward by itself. On X that is a window
- * manager's duty and none runs here: this thread answers the _NET_ACTIVE_WINDOW requests that
- * Mono sends to the root window, so forms get their Activated event, the focus and the top place.
+ * The desktop's own duties, done on a thread of this library since neither a window manager nor a
+ * compositor runs here. Windows activates a window that is shown or brought forward: this thread
+ * answers the _NET_ACTIVE_WINDOW requests that Mono sends to the root window, so forms get their
+ * Activated event, the focus and the top place. A compositor would not draw a fully transparent
+ * window (Form.Opacity 0, or a layered window with alpha 0): such a window is taken off the screen
+ * while its _NET_WM_WINDOW_OPACITY is 0 and put back when it is not.
  */
-static void *activator(void *arg)
+static Window faded[256];
+static int nfaded;
+
+static void follow_opacity(Display *x, Atom op, Window w)
+{
+    Atom type;
+    int format, i;
+    unsigned long n = 0, after;
+    unsigned char *v = NULL;
+    XWindowAttributes a;
+    if (!XGetWindowAttributes(x, w, &a) || failed) return;
+    XGetWindowProperty(x, w, op, 0, 1, False, XA_CARDINAL, &type, &format, &n, &after, &v);
+    int clear = v && n == 1 && *(unsigned long *)v == 0;
+    if (v) XFree(v);
+    for (i = 0; i < nfaded && faded[i] != w; i++) {}
+    if (clear) {
+        if (i == nfaded && nfaded < 256) faded[nfaded++] = w;
+        if (a.map_state != IsUnmapped) XUnmapWindow(x, w);
+    } else if (i < nfaded) {
+        faded[i] = faded[--nfaded];
+        XMapWindow(x, w);
+    }
+}
+
+static void *desktop(void *arg)
 {
     (void)arg;
     Display *x = XOpenDisplay(NULL);
     if (!x) return NULL;
-    Window r = DefaultRootWindow(x);
+    Window r = DefaultRootWindow(x), rr, pp, *c = NULL;
+    unsigned int n = 0;
     Atom active = XInternAtom(x, "_NET_ACTIVE_WINDOW", False);
+    Atom op = XInternAtom(x, "_NET_WM_WINDOW_OPACITY", False);
     XSelectInput(x, r, SubstructureNotifyMask);
+    if (XQueryTree(x, r, &rr, &pp, &c, &n))
+        for (unsigned int i = 0; i < n; i++) XSelectInput(x, c[i], PropertyChangeMask);
+    if (c) XFree(c);
     for (;;) {
         XEvent e;
         XNextEvent(x, &e);
-        if (e.type != ClientMessage || e.xclient.message_type != active || e.xclient.window == r) continue;
-        long w = (long)e.xclient.window;
-        XWindowAttributes a;
         pthread_mutex_lock(&lock);
         XSync(x, False);
         failed = 0;
         old_handler = XSetErrorHandler(on_error);
-        if (XGetWindowAttributes(x, w, &a) && !failed) {
-            XChangeProperty(x, r, active, XA_WINDOW, 32, PropModeReplace, (unsigned char *)&w, 1);
-            XRaiseWindow(x, w);
-            if (a.map_state == IsViewable) XSetInputFocus(x, w, RevertToPointerRoot, CurrentTime);
+        if (e.type == CreateNotify && e.xcreatewindow.parent == r) {
+            XSelectInput(x, e.xcreatewindow.window, PropertyChangeMask);
+        } else if (e.type == MapNotify && e.xmap.event == r) {
+            follow_opacity(x, op, e.xmap.window);
+        } else if (e.type == PropertyNotify && e.xproperty.atom == op) {
+            follow_opacity(x, op, e.xproperty.window);
+        } else if (e.type == ClientMessage && e.xclient.message_type == active && e.xclient.window != r) {
+            long w = (long)e.xclient.window;
+            XWindowAttributes a;
+            if (XGetWindowAttributes(x, w, &a) && !failed) {
+                XChangeProperty(x, r, active, XA_WINDOW, 32, PropModeReplace, (unsigned char *)&w, 1);
+                XRaiseWindow(x, w);
+                if (a.map_state == IsViewable) XSetInputFocus(x, w, RevertToPointerRoot, CurrentTime);
+            }
         }
         XSync(x, False);
         XSetErrorHandler(old_handler);
@@ -663,8 +698,8 @@ static void *activator(void *arg)
     return NULL;
 }
 
-__attribute__((constructor)) static void start_activator(void)
+__attribute__((constructor)) static void start_desktop(void)
 {
     pthread_t t;
-    if (pthread_create(&t, NULL, activator, NULL) == 0) pthread_detach(t);
+    if (pthread_create(&t, NULL, desktop, NULL) == 0) pthread_detach(t);
 }

@@ -52,6 +52,17 @@ Public Class CaptureTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AFilterThatMatchesNothingSavesNoFile()
+        Start()
+        Dim fav As DataRow = g_config.Tables("Favorite").Rows(0)
+        fav("PTN1_FILTER") = "ClassName = 'NoSuchClass'"
+        Startup("SAVE_DIR1_ENABLED") = True
+        g_frmMainWindow.ExecCapture(fav("FavoriteId").ToString, "PTN1", Device())
+        Assert.Null(g_window.WinCaptureParm.SaveFileName(1))
+        Assert.False(g_window.WinCaptureParm.SaveClipboard)
+    End Sub
+
     Private Shared Function MakeFileName(ByVal num As Integer) As String
         Return GetType(clsWindow).GetMethod("MakeFileName", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g_window, {num, "Fav", "Btn"})
     End Function
