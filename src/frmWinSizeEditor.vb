@@ -291,11 +291,7 @@ Public Class frmWinSizeEditor
         Me.TopMost = Me.chkTopMost.Checked
     End Sub
 
-    ''' <summary>
-    ''' Shown as well as Activated: under Mono with no window manager a form is never activated,
-    ''' and this form is shown modeless. Whichever comes first clears ActiveBefore.
-    ''' </summary>
-    Private Sub frmWinSizeEditor_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated, MyBase.Shown
+    Private Sub frmWinSizeEditor_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
         ' フォーム再表示時の処理
         If Me.ActiveBefore Then
             ActivateBefore()
