@@ -291,7 +291,11 @@ Public Class frmWinSizeEditor
         Me.TopMost = Me.chkTopMost.Checked
     End Sub
 
-    Private Sub frmWinSizeEditor_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+    ''' <summary>
+    ''' Shown as well as Activated: the form is shown modeless, and under Mono a modeless Show is
+    ''' not activated. Whichever comes first clears ActiveBefore.
+    ''' </summary>
+    Private Sub frmWinSizeEditor_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated, MyBase.Shown
         ' フォーム再表示時の処理
         If Me.ActiveBefore Then
             ActivateBefore()
