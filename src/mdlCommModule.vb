@@ -238,7 +238,7 @@ Module mdlCommModule
         Dim cs As New CryptoStream(fs, encryptor, CryptoStreamMode.Write)
 
         Dim ms As New MemoryStream()
-        g_config.WriteXml(ms)
+        g_config.WriteXml(ms, XmlWriteMode.WriteSchema)
 
         ms.Position = 0
 

@@ -10,6 +10,7 @@ Public Class SettingsTests
         CommEnd(0)
         Assert.Null(g_config)
         Assert.True(CommStart())
+        Assert.IsType(Of Integer)(g_config.Tables("Startup").Rows(0)("frmMainWindow.Left"))
         Assert.Equal(123, g_config.Tables("Startup").Rows(0)("frmMainWindow.Left"))
         Assert.Equal(g_VersionInfo.FileMajorPart, g_config.Tables("Startup").Rows(0)("Version.Major"))
     End Sub
