@@ -11,19 +11,6 @@ Public Class CaptureTests
         End Get
     End Property
 
-    Private Shared Function Device() As DataRow
-        Dim dr As DataRow = g_config.Tables("InputDevice").NewRow
-        dr("DeviceName") = "LClick"
-        dr("ActionFavorite") = "ActiveFavorite:"
-        dr("ActionButton") = "ActiveButton:"
-        dr("ActionTimer") = "OFF"
-        dr("DrawMouse") = "OFF"
-        For Each c As String In {"KeyEnableSaveClip", "KeyEnableSaveDir1", "KeyEnableSaveDir2", "KeyEnableSaveDir3", "KeyEnableRunClip", "KeyEnableRunDir1", "KeyEnableRunDir2", "KeyEnableRunDir3"}
-            dr(c) = "ON"
-        Next
-        Return dr
-    End Function
-
     <Fact>
     Public Sub AClickOnAButtonSavesTheWindowToAFile()
         Using p As Process = StartWindow("xlogo", "-geometry 120x100+500+300", "XLogo")
@@ -35,7 +22,7 @@ Public Class CaptureTests
                 Dim expected As New Bitmap(120, 100)
                 Graphics.FromImage(expected).CopyFromScreen(500, 300, 0, 0, expected.Size)
 
-                g_frmMainWindow.ExecCapture(fav("FavoriteId").ToString, "PTN0", Device())
+                g_frmMainWindow.ExecCapture(fav("FavoriteId").ToString, "PTN0", Device("LClick", "ActiveFavorite:", "ActiveButton:"))
 
                 Dim saved As String = g_window.WinCaptureParm.SaveFileName(1)
                 Assert.StartsWith(Path.GetFullPath(Path.Combine(g_AppDataPath.Replace("\", "/"), "PNG", fav("FavoriteId").ToString & "_Logo")), Path.GetFullPath(saved))
@@ -58,7 +45,7 @@ Public Class CaptureTests
         Dim fav As DataRow = g_config.Tables("Favorite").Rows(0)
         fav("PTN1_FILTER") = "ClassName = 'NoSuchClass'"
         Startup("SAVE_DIR1_ENABLED") = True
-        g_frmMainWindow.ExecCapture(fav("FavoriteId").ToString, "PTN1", Device())
+        g_frmMainWindow.ExecCapture(fav("FavoriteId").ToString, "PTN1", Device("LClick", "ActiveFavorite:", "ActiveButton:"))
         Assert.Null(g_window.WinCaptureParm.SaveFileName(1))
         Assert.False(g_window.WinCaptureParm.SaveClipboard)
     End Sub

@@ -42,15 +42,7 @@ Public Class KeyboardHookerTests
             fav("PTN0_TITLE") = "Logo"
             fav("PTN0_FILTER") = "ClassName = 'XLogo' AND ProcessId = " & p.Id
             g_config.Tables("Startup").Rows(0)("SAVE_DIR1_ENABLED") = True
-            Dim dev As DataRow = g_config.Tables("InputDevice").NewRow
-            dev("DeviceName") = "PrintScreen"
-            dev("ActionFavorite") = fav("FavoriteId")
-            dev("ActionButton") = "BTN0:"
-            dev("ActionTimer") = "OFF"
-            dev("DrawMouse") = "OFF"
-            For Each c As String In {"KeyEnableSaveClip", "KeyEnableSaveDir1", "KeyEnableSaveDir2", "KeyEnableSaveDir3", "KeyEnableRunClip", "KeyEnableRunDir1", "KeyEnableRunDir2", "KeyEnableRunDir3"}
-                dev(c) = "ON"
-            Next
+            Dim dev As DataRow = Device("PrintScreen", fav("FavoriteId").ToString, "BTN0:")
             g_config.Tables("InputDevice").Rows.Add(dev)
             HotKeySet()
             Try

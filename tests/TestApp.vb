@@ -35,6 +35,22 @@ Friend Module TestApp
     End Sub
 
     ''' <summary>
+    ''' A new InputDevice row, not yet added, with no timer or mouse and every save and command on.
+    ''' </summary>
+    Public Function Device(ByVal name As String, ByVal favorite As String, ByVal button As String) As DataRow
+        Dim dr As DataRow = g_config.Tables("InputDevice").NewRow
+        dr("DeviceName") = name
+        dr("ActionFavorite") = favorite
+        dr("ActionButton") = button
+        dr("ActionTimer") = "OFF"
+        dr("DrawMouse") = "OFF"
+        For Each c As String In {"KeyEnableSaveClip", "KeyEnableSaveDir1", "KeyEnableSaveDir2", "KeyEnableSaveDir3", "KeyEnableRunClip", "KeyEnableRunDir1", "KeyEnableRunDir2", "KeyEnableRunDir3"}
+            dr(c) = "ON"
+        Next
+        Return dr
+    End Function
+
+    ''' <summary>
     ''' Starts an X program and waits until its window is listed by the stand-in.
     ''' </summary>
     Public Function StartWindow(ByVal program As String, ByVal args As String, ByVal className As String) As Process
