@@ -382,9 +382,11 @@ Public Class frmFavorite
             String.Empty, "SORT_NO ASC", DataViewRowState.CurrentRows)
         Me.cboFavorite.DisplayMember = "FavoriteId"
         Me.cboFavorite.ValueMember = "FavoriteId"
-        ' Selects the preset saved by the Closing handler. If that name no longer exists, no
-        ' preset is selected.
+        ' Selects the preset saved by the Closing handler and loads it, since SelectedIndexChanged
+        ' is not raised when the selection stays on the first item. If that name no longer exists,
+        ' no preset is selected.
         Me.cboFavorite.Text = g_config.Tables("Startup").Rows(0)("FavoriteId").ToString
+        Me.SetDetailItem()
 
         Me.ModeChange(False)
 
@@ -685,8 +687,8 @@ Public Class frmFavorite
         tgtRow("PTN4_FONT_SIZE") = Me.txtTitlePTN4.Font.Size
         tgtRow("PTN5_FONT_SIZE") = Me.txtTitlePTN5.Font.Size
 
-        ' Stored as the FontStyle value. SetDetailItem rebuilds the font from these columns
-        ' through g_window.GetFont.
+        ' Stored as the FontStyle's names (for example "Bold, Italic"), which SetDetailItem reads
+        ' back through g_window.GetFont.
         tgtRow("PTN0_FONT_STYLE") = Me.txtTitlePTN0.Font.Style
         tgtRow("PTN1_FONT_STYLE") = Me.txtTitlePTN1.Font.Style
         tgtRow("PTN2_FONT_STYLE") = Me.txtTitlePTN2.Font.Style

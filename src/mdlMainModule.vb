@@ -341,9 +341,8 @@ Module mdlMainModule
             ' Font.Size is a Single going into an Int16 column, so fractional point sizes cannot
             ' be kept.
             InitCol("Favorite", String.Format("PTN{0}_FONT_SIZE", ii), GetType(System.Int16), g_frmMainWindow.lblPTN0.Font.Size)
-            ' Font.Style is a flag set (Bold 1, Italic 2, Underline 4, Strikeout 8) stored as its
-            ' integer sum, for example Bold plus Italic is 3.
-            InitCol("Favorite", String.Format("PTN{0}_FONT_STYLE", ii), GetType(System.Int16), g_frmMainWindow.lblPTN0.Font.Style)
+            ' Font.Style is stored by its names, as GetFont reads it, for example "Bold, Italic".
+            InitCol("Favorite", String.Format("PTN{0}_FONT_STYLE", ii), GetType(System.String), g_frmMainWindow.lblPTN0.Font.Style.ToString)
 
             'フィルタ項目クリア
             InitCol("Favorite", String.Format("PTN{0}_FILTER", ii), GetType(System.String), String.Empty)
