@@ -601,9 +601,13 @@ Public Class frmMainWindow
 
     End Sub
 
-    Private Sub lblPTNx_MouseDown(sender As Object, e As MouseEventArgs) _
-                 Handles lblPTN1.MouseDown, lblPTN2.MouseDown, lblPTN3.MouseDown, _
-                         lblPTN0.MouseDown, lblPTN5.MouseDown, lblPTN4.MouseDown
+    ''' <summary>
+    ''' The capture starts when the button is let go: the bar is hidden for the capture, and a
+    ''' release that came after that would never reach the label.
+    ''' </summary>
+    Private Sub lblPTNx_MouseUp(sender As Object, e As MouseEventArgs) _
+                 Handles lblPTN1.MouseUp, lblPTN2.MouseUp, lblPTN3.MouseUp, _
+                         lblPTN0.MouseUp, lblPTN5.MouseUp, lblPTN4.MouseUp
 
         ' 44 is the Keys.PrintScreen code, so the name contains "PrintScreen". It is rewritten as
         ' "LClick" or "RClick" to look up the InputDevice row for mouse clicks.

@@ -97,19 +97,22 @@ static Window parent_of(Window w)
     return failed ? 0 : p;
 }
 
-static int pid_of(Window w)
+/* The process of the client that made the window (also used by winapi_hook.c on its connection). */
+int pid_on(Display *x, Window w)
 {
     XResClientIdSpec spec = { w, XRES_CLIENT_ID_PID_MASK };
     long n = 0;
     XResClientIdValue *ids = NULL;
     int pid = 0;
-    if (XResQueryClientIds(d, 1, &spec, &n, &ids) == Success) {
+    if (XResQueryClientIds(x, 1, &spec, &n, &ids) == Success) {
         for (long i = 0; i < n; i++)
             if (XResGetClientIdType(&ids[i]) == XRES_CLIENT_ID_PID) pid = XResGetClientPid(&ids[i]);
         XResClientIdsDestroy(n, ids);
     }
     return pid;
 }
+
+static int pid_of(Window w) { return pid_on(d, w); }
 
 static Window toplevel_of(Window w)
 {

@@ -9,16 +9,23 @@
  * held without Ctrl) and a KBDLLHOOKSTRUCT whose vkCode is the Windows virtual-key code of the
  * key's unshifted keysym. The procedure runs on that thread, as Windows never does: the caller
  * moves its work to its own thread. UnhookWindowsHookEx stops and joins the thread.
+ *
+ * Windows keeps one keyboard state for all programs, while Mono follows Shift, Ctrl and Alt only
+ * from the key events that reach its own windows: a modifier press or release that goes to another
+ * program's window is also sent to a window of this process (XSendEvent), so that
+ * Control.ModifierKeys stays in step.
  */
 #include <X11/Xlib.h>
 #include <X11/XKBlib.h>
 #include <X11/Xproto.h>
 #include <X11/keysym.h>
+#include <X11/extensions/XRes.h>
 #include <X11/extensions/record.h>
 #include <poll.h>
 #include <pthread.h>
 #include <stdint.h>
 #include <stdlib.h>
+#include <unistd.h>
 
 #define WH_KEYBOARD_LL 13
 #define HC_ACTION 0
@@ -107,6 +114,28 @@ static uint32_t vk_of(KeySym s, KeySym shifted, int numlock)
     return 0;
 }
 
+int pid_on(Display *x, Window w); /* winapi.c */
+
+/* Hands a modifier key event that went to another program's window to a window of this process. */
+static void share_modifier(Display *x, int type, KeyCode code, unsigned int state, Time time)
+{
+    Window root = DefaultRootWindow(x), focus, r, p, *c = NULL;
+    int revert, i;
+    unsigned int n = 0, m;
+    XGetInputFocus(x, &focus, &revert);
+    if (focus == PointerRoot) XQueryPointer(x, root, &r, &focus, &i, &i, &i, &i, &m);
+    if (focus > PointerRoot && pid_on(x, focus) == getpid()) return;
+    if (XQueryTree(x, root, &r, &p, &c, &n))
+        for (unsigned int k = 0; k < n; k++)
+            if (pid_on(x, c[k]) == getpid()) {
+                XKeyEvent e = { type, 0, True, x, c[k], root, None, time, 0, 0, 0, 0, state, code, True };
+                XSendEvent(x, c[k], False, NoEventMask, (XEvent *)&e);
+                XFlush(x);
+                break;
+            }
+    if (c) XFree(c);
+}
+
 static void on_record(XPointer arg, XRecordInterceptData *r)
 {
     Hook *h = (Hook *)arg;
@@ -121,6 +150,7 @@ static void on_record(XPointer arg, XRecordInterceptData *r)
             KBDLLHOOKSTRUCT k = { vk_of(s, shifted, (state & Mod2Mask) != 0), (uint32_t)(code - 8) & 0xff, 0,
                                   ev->u.keyButtonPointer.time, 0 };
             int alt = (state & Mod1Mask) != 0 && (state & ControlMask) == 0;
+            if (k.vkCode >= 0xA0 && k.vkCode <= 0xA5) share_modifier(h->ctrl, type, code, state, k.time);
             if (k.vkCode) {
                 if (alt) k.flags |= LLKHF_ALTDOWN;
                 if (type == KeyRelease) k.flags |= LLKHF_UP;
