@@ -5,19 +5,6 @@ Imports System.Threading
 ''' </summary>
 Public Class KeyboardHookerTests
 
-    Private Shared Sub Key(ByVal name As String)
-        Process.Start("xdotool", "key " & name).WaitForExit()
-    End Sub
-
-    Private Shared Function PumpUntil(ByVal done As Func(Of Boolean), ByVal ms As Integer) As Boolean
-        Dim sw As Stopwatch = Stopwatch.StartNew
-        While Not done() AndAlso sw.ElapsedMilliseconds < ms
-            Application.DoEvents()
-            Thread.Sleep(20)
-        End While
-        Return done()
-    End Function
-
     <Fact>
     Public Sub KeyUpCarriesTheVirtualKeyOnTheCreatingThread()
         Start()

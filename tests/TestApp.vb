@@ -35,6 +35,67 @@ Friend Module TestApp
     End Sub
 
     ''' <summary>
+    ''' Shows a dialog with open and, from a timer that runs in its modal loop, hands the shown form of
+    ''' type T to act once its Activated handler has loaded it (its ActiveBefore flag is cleared). An
+    ''' exception in act closes the dialog and is thrown again here.
+    ''' </summary>
+    Public Sub InDialog(Of T As Form)(ByVal open As Action, ByVal act As Action(Of T))
+        Dim err As Exception = Nothing
+        Dim tm As New Timer With {.Interval = 100}
+        Dim sw As Stopwatch = Stopwatch.StartNew
+        AddHandler tm.Tick, Sub()
+                                Dim f As T = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible)
+                                Dim loaded As Boolean = f IsNot Nothing AndAlso Not CObj(f).ActiveBefore
+                                If Not loaded AndAlso sw.ElapsedMilliseconds < 5000 Then Return
+                                tm.Stop()
+                                Try
+                                    If Not loaded Then Throw New TimeoutException(GetType(T).Name & " was not shown and loaded")
+                                    act(f)
+                                Catch ex As Exception
+                                    err = ex
+                                    If f IsNot Nothing Then f.Close()
+                                End Try
+                            End Sub
+        tm.Start()
+        open()
+        tm.Dispose()
+        If err IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(err).Throw()
+    End Sub
+
+    ''' <summary>
+    ''' Runs body, then puts the settings back as they were and rebuilds the bar and hotkeys from them.
+    ''' </summary>
+    Public Sub KeepSettings(ByVal body As Action)
+        Start()
+        Dim saved As DataSet = g_config.Copy
+        Try
+            body()
+        Finally
+            g_config = saved
+            g_frmMainWindow.ActivateBefore()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Presses keys on the X server (xdotool key names), as a person would.
+    ''' </summary>
+    Public Sub Key(ByVal names As String)
+        Process.Start("xdotool", "key " & names).WaitForExit()
+    End Sub
+
+    ''' <summary>
+    ''' Runs the message loop until done is true or ms have passed; returns done.
+    ''' </summary>
+    Public Function PumpUntil(ByVal done As Func(Of Boolean), ByVal ms As Integer) As Boolean
+        Dim sw As Stopwatch = Stopwatch.StartNew
+        While Not done() AndAlso sw.ElapsedMilliseconds < ms
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+        Return done()
+    End Function
+
+    ''' <summary>
     ''' A new InputDevice row, not yet added, with no timer or mouse and every save and command on.
     ''' </summary>
     Public Function Device(ByVal name As String, ByVal favorite As String, ByVal button As String) As DataRow
