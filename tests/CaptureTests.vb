@@ -50,6 +50,55 @@ Public Class CaptureTests
         Assert.False(g_window.WinCaptureParm.SaveClipboard)
     End Sub
 
+    ''' <summary>
+    ''' Clicks a bar button as a person does (xdotool holds the mouse button down a moment, Shift
+    ''' around it when asked) while the message loop runs, and waits for the capture it starts.
+    ''' </summary>
+    Private Shared Sub ClickOnTheBar(ByVal lbl As Label, ByVal button As Integer, ByVal shift As Boolean)
+        Dim pt As Point = lbl.PointToScreen(New Point(lbl.Width \ 2, lbl.Height \ 2))
+        Dim steps As String = String.Format("mousemove {0} {1} mousedown {2} sleep 0.15 mouseup {2}", pt.X, pt.Y, button)
+        If shift Then steps = "keydown shift sleep 0.3 " & steps & " sleep 0.5 keyup shift"
+        g_window.WinCaptureParm.SaveFileName = New String(3) {}
+        Dim p As Process = Process.Start("xdotool", steps)
+        PumpUntil(Function() p.HasExited AndAlso g_window.WinCaptureParm.SaveFileName.Any(Function(f) f IsNot Nothing), 5000)
+    End Sub
+
+    <Fact>
+    Public Sub HeldClicksOnTheBarCaptureTheirButtonWithTheModifiersReallyDown()
+        Using p As Process = StartWindow("xlogo", "-geometry 100x80+600+500", "XLogo")
+            Try
+                KeepSettings(Sub()
+                                 Dim fav As DataRow = g_config.Tables("Favorite").Select("FavoriteId = '" & Startup("FavoriteId").ToString & "'")(0)
+                                 fav("PTN0_TITLE") = "A"
+                                 fav("PTN1_TITLE") = "B"
+                                 fav("PTN0_FILTER") = "ProcessId = " & p.Id
+                                 fav("PTN1_FILTER") = "ProcessId = " & p.Id
+                                 Startup("SAVE_DIR1_ENABLED") = True
+                                 Startup("SAVE_DIR3_ENABLED") = True
+                                 Dim left As DataRow = Device("LClick", "ActiveFavorite:", "ActiveButton:")
+                                 Dim shiftRight As DataRow = Device("Shift + RClick", "ActiveFavorite:", "ActiveButton:")
+                                 left("KeyEnableSaveDir3") = "OFF"
+                                 shiftRight("KeyEnableSaveDir1") = "OFF"
+                                 shiftRight("ActionTimer") = "ON"
+                                 Startup("TIMER_SEC") = 1
+                                 g_config.Tables("InputDevice").Rows.Add(left)
+                                 g_config.Tables("InputDevice").Rows.Add(shiftRight)
+                                 g_frmMainWindow.ActivateBefore()
+
+                                 ' Shift is let go while the bar is hidden for the countdown.
+                                 ClickOnTheBar(g_frmMainWindow.lblPTN0, 3, True)
+                                 Assert.Null(g_window.WinCaptureParm.SaveFileName(1))
+                                 Assert.Contains("_A", g_window.WinCaptureParm.SaveFileName(3))
+                                 ClickOnTheBar(g_frmMainWindow.lblPTN1, 1, False)
+                                 Assert.Null(g_window.WinCaptureParm.SaveFileName(3))
+                                 Assert.Contains("_B", g_window.WinCaptureParm.SaveFileName(1))
+                             End Sub)
+            Finally
+                p.Kill()
+            End Try
+        End Using
+    End Sub
+
     Private Shared Function MakeFileName(ByVal num As Integer) As String
         Return GetType(clsWindow).GetMethod("MakeFileName", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g_window, {num, "Fav", "Btn"})
     End Function

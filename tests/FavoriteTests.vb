@@ -5,29 +5,12 @@ Imports System.Reflection
 ''' </summary>
 Public Class FavoriteTests
 
-    ''' <summary>
-    ''' Opens the editor from the bar's menu and runs work inside its modal loop once it has been
-    ''' activated, then closes it with its close button.
-    ''' </summary>
-    Private Shared Sub InEditor(ByVal work As Action)
-        Dim t As New Timer With {.Interval = 200}
-        Dim sw As Stopwatch = Stopwatch.StartNew
-        Dim failure As Exception = Nothing
-        AddHandler t.Tick, Sub()
-                               If g_frmFavorite.ActiveBefore AndAlso sw.ElapsedMilliseconds < 5000 Then Return
-                               t.Stop()
-                               Try
-                                   Assert.False(g_frmFavorite.ActiveBefore)
-                                   work()
-                                   failure = Nothing
-                               Catch ex As Exception
-                                   failure = ex
-                               End Try
-                               g_frmFavorite.btnClose.PerformClick()
-                           End Sub
-        t.Start()
-        g_frmMainWindow.mniFavorite.PerformClick()
-        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+    Private Shared Sub InEditor(ByVal work As Action(Of frmFavorite))
+        InDialog(Of frmFavorite)(AddressOf g_frmMainWindow.mniFavorite.PerformClick,
+                                 Sub(f)
+                                     work(f)
+                                     f.btnClose.PerformClick()
+                                 End Sub)
     End Sub
 
     <Fact>
@@ -40,10 +23,10 @@ Public Class FavoriteTests
         ' A new editor, as after a start, whose selection stays on the first favorite.
         g_frmFavorite.Dispose()
         g_frmFavorite = New frmFavorite
-        InEditor(Sub()
-                     Assert.Equal(fav("FavoriteId"), g_frmFavorite.txtName.Text)
-                     Assert.Equal("BBB", g_frmFavorite.txtTitlePTN1.Text)
-                     Dim unitHeight() As Integer = GetType(frmFavorite).GetField("m_UnitHeightEx1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(g_frmFavorite)
+        InEditor(Sub(f)
+                     Assert.Equal(fav("FavoriteId"), f.txtName.Text)
+                     Assert.Equal("BBB", f.txtTitlePTN1.Text)
+                     Dim unitHeight() As Integer = GetType(frmFavorite).GetField("m_UnitHeightEx1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
                      Assert.Equal(37, unitHeight(1))
                  End Sub)
     End Sub
@@ -52,12 +35,12 @@ Public Class FavoriteTests
     Public Sub ABoldTitleSavedByTheEditorIsBoldAfterARestart()
         Start()
         g_config.Tables("Startup").Rows(0)("FavoriteId") = g_config.Tables("Favorite").Rows(0)("FavoriteId")
-        InEditor(Sub()
-                     g_frmFavorite.btnEdit.PerformClick()
-                     g_frmFavorite.txtName.Text = "Bold"
-                     g_frmFavorite.txtTitlePTN0.Text = "AAA"
-                     g_frmFavorite.txtTitlePTN0.Font = New Font(g_frmFavorite.txtTitlePTN0.Font, FontStyle.Bold)
-                     g_frmFavorite.btnSave.PerformClick()
+        InEditor(Sub(f)
+                     f.btnEdit.PerformClick()
+                     f.txtName.Text = "Bold"
+                     f.txtTitlePTN0.Text = "AAA"
+                     f.txtTitlePTN0.Font = New Font(f.txtTitlePTN0.Font, FontStyle.Bold)
+                     f.btnSave.PerformClick()
                  End Sub)
         Assert.True(g_frmMainWindow.lblPTN0.Font.Bold)
         CommEnd(0)
