@@ -13,7 +13,7 @@ install_missing() {
     command -v Xvfb >/dev/null || need+=(xvfb)
     command -v resgen >/dev/null || need+=(mono-devel)
     command -v gcc >/dev/null || need+=(gcc)
-    for p in libx11-dev libxres-dev libxfixes-dev libxtst-dev libgdiplus x11-apps xdotool; do
+    for p in libx11-dev libxres-dev libxfixes-dev libxcomposite-dev libxtst-dev libgdiplus x11-apps xdotool; do
         dpkg -s $p >/dev/null 2>&1 || need+=($p)
     done
     if [ ${#need[@]} -gt 0 ]; then
@@ -25,7 +25,7 @@ install_missing() {
 build() {
     dotnet build src/actCapture.vbproj -nologo -v q
     dotnet build stubs/OldConfigConverter/OldConfigConverter.vbproj -nologo -v q -o "$OUT"
-    gcc -shared -fPIC -O2 -o "$OUT/libactwinapi.so" stubs/winapi*.c -lX11 -lXRes -lXfixes -lXtst -ldl -lpthread
+    gcc -shared -fPIC -O2 -o "$OUT/libactwinapi.so" stubs/winapi*.c -lX11 -lXRes -lXfixes -lXcomposite -lXtst -ldl -lpthread
 }
 
 display() {

@@ -1,19 +1,23 @@
 /*
  * Stand-in for the Windows API (user32, gdi32, dwmapi, shell32) that actCapture calls through
  * mdlWindowAPIs and clsWindow. Those DLLs do not exist on Linux; this library does what each
- * called function does, on the X server the program runs on (Xlib, X-Resource, XFixes), and
- * actCapture.exe.config maps the DLL names to it with Mono's <dllmap>. The keyboard hook
- * functions are in winapi_hook.c.
+ * called function does, on the X server the program runs on (Xlib, X-Resource, XFixes,
+ * Composite), and actCapture.exe.config maps the DLL names to it with Mono's <dllmap>. The
+ * keyboard hook functions are in winapi_hook.c.
  *
  * Model: a window handle is an X window id; with no window manager the top-level windows are
  * the children of the root window and the z-order is the X stacking order. Mono hands out a
  * form's client window as its Handle: for this process's own windows the top-level window
- * that holds it is used. Extended style and layered attributes are kept here per window.
+ * that holds it is used. A window's rectangle is the whole window, its X border included, as
+ * Windows' window rectangle is. Extended style and layered attributes are kept here per window.
+ * The top-level windows are redirected (Composite, automatic: the screen looks the same) so that
+ * each keeps its whole content, off the screen too, for PrintWindow.
  */
 #include <X11/Xlib.h>
 #include <X11/Xutil.h>
 #include <X11/Xatom.h>
 #include <X11/extensions/XRes.h>
+#include <X11/extensions/Xcomposite.h>
 #include <X11/extensions/Xfixes.h>
 #include <dlfcn.h>
 #include <iconv.h>
@@ -60,11 +64,18 @@ static int (*old_handler)(Display *, XErrorEvent *);
 
 static int begin(void)
 {
+    static int redirected;
+    int ev, er, major = 0, minor = 2;
     pthread_mutex_lock(&lock);
     if (!dpy()) { pthread_mutex_unlock(&lock); return 0; }
     XSync(d, False);
-    failed = 0;
     old_handler = XSetErrorHandler(on_error);
+    /* Once, for as long as this connection lives; other clients may ask for the same. */
+    if (!redirected++ && XCompositeQueryExtension(d, &ev, &er) && XCompositeQueryVersion(d, &major, &minor)) {
+        XCompositeRedirectSubwindows(d, root, CompositeRedirectAutomatic);
+        XSync(d, False);
+    }
+    failed = 0;
     return 1;
 }
 
@@ -131,7 +142,7 @@ static int attrs(Window w, XWindowAttributes *a)
     return w && XGetWindowAttributes(d, w, a) && !failed;
 }
 
-/* The window's geometry in root coordinates: the outer corner and the size, as X gives them. */
+/* The whole window in root coordinates: from its outer corner, border included on every side. */
 static int root_rect(Window w, RECT *r)
 {
     XWindowAttributes a;
@@ -140,8 +151,8 @@ static int root_rect(Window w, RECT *r)
     if (!attrs(w, &a) || !XTranslateCoordinates(d, w, root, 0, 0, &x, &y, &child) || failed) return 0;
     r->left = x - a.border_width;
     r->top = y - a.border_width;
-    r->right = r->left + a.width;
-    r->bottom = r->top + a.height;
+    r->right = r->left + a.width + 2 * a.border_width;
+    r->bottom = r->top + a.height + 2 * a.border_width;
     return 1;
 }
 
@@ -314,8 +325,8 @@ int GetWindowPlacement(void *h, WINDOWPLACEMENT *wp)
         wp->ptMin.x = wp->ptMin.y = wp->ptMax.x = wp->ptMax.y = -1;
         wp->rcNormal.left = a.x;
         wp->rcNormal.top = a.y;
-        wp->rcNormal.right = a.x + a.width;
-        wp->rcNormal.bottom = a.y + a.height;
+        wp->rcNormal.right = a.x + a.width + 2 * a.border_width;
+        wp->rcNormal.bottom = a.y + a.height + 2 * a.border_width;
     }
     end();
     return ok;
@@ -336,8 +347,8 @@ int SetWindowPlacement(void *h, const WINDOWPLACEMENT *wp)
     Window w = resolve(h);
     int ok = attrs(w, &a);
     if (ok) {
-        int cw = wp->rcNormal.right - wp->rcNormal.left;
-        int ch = wp->rcNormal.bottom - wp->rcNormal.top;
+        int cw = wp->rcNormal.right - wp->rcNormal.left - 2 * a.border_width;
+        int ch = wp->rcNormal.bottom - wp->rcNormal.top - 2 * a.border_width;
         XMoveResizeWindow(d, w, wp->rcNormal.left, wp->rcNormal.top, cw > 0 ? cw : 1, ch > 0 ? ch : 1);
         show(w, wp->showCmd);
     }
@@ -368,8 +379,8 @@ int SetWindowPos(void *h, void *after, int x, int y, int cx, int cy, unsigned in
         intptr_t ia = (intptr_t)after;
         if (!(flags & 2)) { ch.x = x; ch.y = y; mask |= CWX | CWY; }
         if (!(flags & 1)) {
-            ch.width = cx > 0 ? cx : 1;
-            ch.height = cy > 0 ? cy : 1;
+            ch.width = cx - 2 * a.border_width > 0 ? cx - 2 * a.border_width : 1;
+            ch.height = cy - 2 * a.border_width > 0 ? cy - 2 * a.border_width : 1;
             mask |= CWWidth | CWHeight;
         }
         if (!(flags & 4)) {
@@ -526,30 +537,32 @@ static int draw_argb(void *hdc, const uint32_t *px, int w, int h, int x, int y)
     return ok;
 }
 
-/* user32: PrintWindow reads the window's own pixels, for the part of it that is on the screen. */
+/* user32: PrintWindow draws the whole window, border and parts off the screen included, from the
+ * pixmap that holds its top-level window's content; a child is the part of it under the child. */
 int PrintWindow(void *h, void *hdc, int flags)
 {
-    XWindowAttributes a, ra;
-    RECT r;
+    XWindowAttributes a;
+    RECT r, t;
     int ok = 0;
     (void)flags;
     if (!begin()) return 0;
-    Window w = resolve(h);
-    if (attrs(w, &a) && a.map_state == IsViewable && root_rect(w, &r) && attrs(root, &ra)) {
-        int bw = a.border_width;
-        int x0 = r.left + bw < 0 ? -(r.left + bw) : 0, y0 = r.top + bw < 0 ? -(r.top + bw) : 0;
-        int x1 = r.left + bw + a.width > ra.width ? ra.width - r.left - bw : a.width;
-        int y1 = r.top + bw + a.height > ra.height ? ra.height - r.top - bw : a.height;
-        XImage *img = x1 > x0 && y1 > y0 ? XGetImage(d, w, x0, y0, x1 - x0, y1 - y0, AllPlanes, ZPixmap) : NULL;
+    Window w = resolve(h), top = toplevel_of(w);
+    if (attrs(w, &a) && a.map_state == IsViewable && root_rect(w, &r) && root_rect(top, &t)) {
+        int x0 = r.left > t.left ? r.left - t.left : 0, y0 = r.top > t.top ? r.top - t.top : 0;
+        int x1 = (r.right < t.right ? r.right : t.right) - t.left;
+        int y1 = (r.bottom < t.bottom ? r.bottom : t.bottom) - t.top;
+        Pixmap pix = XCompositeNameWindowPixmap(d, top);
+        XImage *img = x1 > x0 && y1 > y0 ? XGetImage(d, pix, x0, y0, x1 - x0, y1 - y0, AllPlanes, ZPixmap) : NULL;
         if (img && !failed) {
             int iw = x1 - x0, ih = y1 - y0;
             uint32_t *px = malloc((size_t)iw * ih * 4);
             for (int y = 0; px && y < ih; y++)
                 for (int x = 0; x < iw; x++) px[y * iw + x] = 0xFF000000u | (uint32_t)(XGetPixel(img, x, y) & 0xFFFFFF);
-            ok = px && draw_argb(hdc, px, iw, ih, x0 + bw, y0 + bw);
+            ok = px && draw_argb(hdc, px, iw, ih, x0 + t.left - r.left, y0 + t.top - r.top);
             free(px);
         }
         if (img) XDestroyImage(img);
+        if (pix) XFreePixmap(d, pix);
     }
     end();
     return ok;

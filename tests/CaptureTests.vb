@@ -19,7 +19,7 @@ Public Class CaptureTests
                 fav("PTN0_TITLE") = "Logo"
                 fav("PTN0_FILTER") = "ClassName = 'XLogo' AND ProcessId = " & p.Id
                 Startup("SAVE_DIR1_ENABLED") = True
-                Dim expected As New Bitmap(120, 100)
+                Dim expected As New Bitmap(122, 102)
                 Graphics.FromImage(expected).CopyFromScreen(500, 300, 0, 0, expected.Size)
 
                 g_frmMainWindow.ExecCapture(fav("FavoriteId").ToString, "PTN0", Device("LClick", "ActiveFavorite:", "ActiveButton:"))
@@ -28,7 +28,7 @@ Public Class CaptureTests
                 Assert.StartsWith(Path.GetFullPath(Path.Combine(g_AppDataPath.Replace("\", "/"), "PNG", fav("FavoriteId").ToString & "_Logo")), Path.GetFullPath(saved))
                 Using img As New Bitmap(saved)
                     Assert.Equal(expected.Size, img.Size)
-                    For Each pt As Point In {New Point(0, 0), New Point(60, 50), New Point(119, 99), New Point(30, 70)}
+                    For Each pt As Point In {New Point(0, 0), New Point(60, 50), New Point(121, 101), New Point(30, 70)}
                         Assert.Equal(expected.GetPixel(pt.X, pt.Y).ToArgb, img.GetPixel(pt.X, pt.Y).ToArgb)
                     Next
                 End Using
@@ -118,10 +118,10 @@ Public Class CaptureTests
                 Startup("SAVE_DIR1_BACK_COLOR") = Color.Red.ToArgb
                 Startup("SAVE_DIR1_TRANSPARENT") = 60
                 Using img As Bitmap = CaptureTo(p, CAP_ZAHYO_MODE_NOT, 0, 0, 0, 0)
-                    Assert.Equal(New Rectangle(200, 500, 100, 80), g_window.WinCaptureParm.CaptureRange)
+                    Assert.Equal(New Rectangle(200, 500, 102, 82), g_window.WinCaptureParm.CaptureRange)
                 End Using
                 Using img As Bitmap = CaptureTo(p, CAP_ZAHYO_MODE_SOT, -10, -10, 10, 10)
-                    Assert.Equal(New Rectangle(190, 490, 120, 100), g_window.WinCaptureParm.CaptureRange)
+                    Assert.Equal(New Rectangle(190, 490, 122, 102), g_window.WinCaptureParm.CaptureRange)
                     Assert.Equal(Color.FromArgb(102, Color.Red).ToArgb, img.GetPixel(5, 5).ToArgb)
                     Assert.Equal(255, img.GetPixel(60, 50).A)
                 End Using
@@ -131,6 +131,25 @@ Public Class CaptureTests
                 End Using
             Finally
                 p.Kill()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AWindowPartlyOffTheScreenIsCapturedWhole()
+        Using off As Process = StartWindow("xlogo", "-geometry 200x150+1180+100", "XLogo"), onScreen As Process = StartWindow("xlogo", "-geometry 200x150+700+100", "XLogo")
+            Try
+                Using img As Bitmap = CaptureTo(off, CAP_ZAHYO_MODE_NOT, 0, 0, 0, 0), expected As Bitmap = CaptureTo(onScreen, CAP_ZAHYO_MODE_NOT, 0, 0, 0, 0)
+                    Assert.Equal(New Size(202, 152), img.Size)
+                    For x As Integer = 0 To 201
+                        For y As Integer = 0 To 151
+                            Assert.Equal(expected.GetPixel(x, y).ToArgb, img.GetPixel(x, y).ToArgb)
+                        Next
+                    Next
+                End Using
+            Finally
+                off.Kill()
+                onScreen.Kill()
             End Try
         End Using
     End Sub

@@ -15,7 +15,8 @@ Public Class WindowTests
                 Assert.Equal("xlogo", r("Title"))
                 Assert.Equal("/usr/bin/xlogo", r("AppPath"))
                 Assert.Equal("Normal", r("WindowState"))
-                Assert.Equal(New Rectangle(310, 220, 210, 160), Rectangle.FromLTRB(r("Left"), r("Top"), r("Right"), r("Bottom")))
+                ' The rectangle is the whole window: xlogo's 1-px border on every side included.
+                Assert.Equal(New Rectangle(310, 220, 212, 162), Rectangle.FromLTRB(r("Left"), r("Top"), r("Right"), r("Bottom")))
                 Assert.NotEmpty(g_window.Item.Select("TreeLevel = 1 AND ParentHwnd = " & r("CurrentHwnd").ToString))
                 Assert.Empty(g_window.Item.Select("ProcessId = " & Process.GetCurrentProcess.Id))
             Finally
