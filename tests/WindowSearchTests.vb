@@ -36,8 +36,7 @@ Public Class WindowSearchTests
                 Assert.Equal(Color.White.ToArgb, rows(a.Id.ToString).ToArgb)
                 Assert.Equal(Color.FromArgb(&HC8, &HC8, &HC8).ToArgb, rows(b.Id.ToString).ToArgb)
                 Assert.NotNull(shown)
-                Assert.InRange(shown.Width, 100, 102)
-                Assert.InRange(shown.Height, 80, 82)
+                Assert.Equal(New Size(102, 82), shown.Size)
                 Assert.Equal(Color.Red.ToArgb, shown.GetPixel(5, 5).ToArgb)
             Finally
                 a.Kill()
