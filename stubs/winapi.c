@@ -71,9 +71,12 @@ static int begin(void)
     XSync(d, False);
     old_handler = XSetErrorHandler(on_error);
     /* Once, for as long as this connection lives; other clients may ask for the same. */
-    if (!redirected++ && XCompositeQueryExtension(d, &ev, &er) && XCompositeQueryVersion(d, &major, &minor)) {
-        XCompositeRedirectSubwindows(d, root, CompositeRedirectAutomatic);
-        XSync(d, False);
+    if (!redirected) {
+        redirected = 1;
+        if (XCompositeQueryExtension(d, &ev, &er) && XCompositeQueryVersion(d, &major, &minor)) {
+            XCompositeRedirectSubwindows(d, root, CompositeRedirectAutomatic);
+            XSync(d, False);
+        }
     }
     failed = 0;
     return 1;

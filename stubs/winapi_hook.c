@@ -19,7 +19,6 @@
 #include <X11/XKBlib.h>
 #include <X11/Xproto.h>
 #include <X11/keysym.h>
-#include <X11/extensions/XRes.h>
 #include <X11/extensions/record.h>
 #include <poll.h>
 #include <pthread.h>
