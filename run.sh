@@ -13,7 +13,7 @@ install_missing() {
     command -v Xvfb >/dev/null || need+=(xvfb)
     command -v resgen >/dev/null || need+=(mono-devel)
     command -v gcc >/dev/null || need+=(gcc)
-    for p in libx11-dev libxres-dev libxfixes-dev libxcomposite-dev libxtst-dev libgdiplus x11-apps xdotool; do
+    for p in libx11-dev libxres-dev libxfixes-dev libxcomposite-dev libxtst-dev libgdiplus x11-apps x11-utils xdotool; do
         dpkg -s $p >/dev/null 2>&1 || need+=($p)
     done
     if [ ${#need[@]} -gt 0 ]; then
@@ -31,9 +31,10 @@ build() {
 display() {
     if [ -z "${DISPLAY:-}" ]; then
         export DISPLAY=:${XVFB_DISPLAY:-99}
-        if ! xdpyinfo >/dev/null 2>&1 && ! [ -e /tmp/.X11-unix/X${DISPLAY#:} ]; then
+        if ! xdpyinfo >/dev/null 2>&1; then
+            # a socket or lock left by a server that has gone is replaced by Xvfb itself
             Xvfb "$DISPLAY" -screen 0 1280x1024x24 -nolisten tcp >/dev/null 2>&1 &
-            for _ in $(seq 50); do [ -e /tmp/.X11-unix/X${DISPLAY#:} ] && break; sleep 0.1; done
+            for _ in $(seq 50); do xdpyinfo >/dev/null 2>&1 && break; sleep 0.1; done
         fi
     fi
     export MONO_IOMAP=all
