@@ -27,36 +27,7 @@ Public Class frmTestViewer
     ''' </summary>
     Public Sub ActivateBefore()
 
-        ' WindowState is applied before the bounds, so each branch below knows whether the saved
-        ' rectangle is the live position or only the restore position.
-        WindowState = g_config.Tables("Startup").Rows(0)("frmTestViewer.WindowState")
-        Dim rect As Rectangle = g_window.GetNormalPos(Me.Handle)
-        rect.X = g_config.Tables("Startup").Rows(0)("frmTestViewer.Left")
-        rect.Y = g_config.Tables("Startup").Rows(0)("frmTestViewer.Top")
-        rect.Width = g_config.Tables("Startup").Rows(0)("frmTestViewer.Width")
-        rect.Height = g_config.Tables("Startup").Rows(0)("frmTestViewer.Height")
-        Select Case WindowState
-            Case FormWindowState.Normal
-                g_window.SetNormalPos(Me.Handle, rect)
-                '通常状態でタイトルバーが画面外だった場合、強制的に移動
-                If Left < Screen.GetWorkingArea(Me).Left Then
-                    Left = Screen.GetWorkingArea(Me).Left
-                End If
-                If Top < Screen.GetWorkingArea(Me).Top Then
-                    Top = Screen.GetWorkingArea(Me).Top
-                End If
-            Case Else
-                ' When maximized or minimized, Left and Top give the current position, not the
-                ' restore position. The saved rectangle is clamped instead, before it becomes the
-                ' restore bounds.
-                If rect.X < Screen.GetWorkingArea(Me).Left Then
-                    rect.X = Screen.GetWorkingArea(Me).Left
-                End If
-                If rect.Y < Screen.GetWorkingArea(Me).Top Then
-                    rect.Y = Screen.GetWorkingArea(Me).Top
-                End If
-                g_window.SetNormalPos(Me.Handle, rect)
-        End Select
+        RestoreFormBounds(Me, "frmTestViewer")
 
     End Sub
 
@@ -328,12 +299,7 @@ Public Class frmTestViewer
     ''' normal size. ActivateBefore reads these values back.
     ''' </summary>
     Private Sub frmTestViewer_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim rect As Rectangle = g_window.GetNormalPos(Me.Handle)
-        g_config.Tables("Startup").Rows(0)("frmTestViewer.WindowState") = CShort(WindowState)
-        g_config.Tables("Startup").Rows(0)("frmTestViewer.Left") = rect.X
-        g_config.Tables("Startup").Rows(0)("frmTestViewer.Top") = rect.Y
-        g_config.Tables("Startup").Rows(0)("frmTestViewer.Width") = rect.Width
-        g_config.Tables("Startup").Rows(0)("frmTestViewer.Height") = rect.Height
+        SaveFormBounds(Me, "frmTestViewer")
     End Sub
 
 End Class

@@ -63,33 +63,7 @@ Public Class frmWinSizeEditor
     ''' </summary>
     Public Sub ActivateBefore()
 
-        ' WindowState is applied before the bounds, so each branch below knows whether the saved
-        ' rectangle is the live position or only the restore position.
-        WindowState = g_config.Tables("Startup").Rows(0)("frmWinSizeEditor.WindowState")
-        Dim rect As Rectangle = g_window.GetNormalPos(Me.Handle)
-        rect.X = g_config.Tables("Startup").Rows(0)("frmWinSizeEditor.Left")
-        rect.Y = g_config.Tables("Startup").Rows(0)("frmWinSizeEditor.Top")
-        rect.Width = g_config.Tables("Startup").Rows(0)("frmWinSizeEditor.Width")
-        rect.Height = g_config.Tables("Startup").Rows(0)("frmWinSizeEditor.Height")
-        Select Case WindowState
-            Case FormWindowState.Normal
-                g_window.SetNormalPos(Me.Handle, rect)
-                '通常状態でタイトルバーが画面外だった場合、強制的に移動
-                If Left < Screen.GetWorkingArea(Me).Left Then
-                    Left = Screen.GetWorkingArea(Me).Left
-                End If
-                If Top < Screen.GetWorkingArea(Me).Top Then
-                    Top = Screen.GetWorkingArea(Me).Top
-                End If
-            Case Else
-                If rect.X < Screen.GetWorkingArea(Me).Left Then
-                    rect.X = Screen.GetWorkingArea(Me).Left
-                End If
-                If rect.Y < Screen.GetWorkingArea(Me).Top Then
-                    rect.Y = Screen.GetWorkingArea(Me).Top
-                End If
-                g_window.SetNormalPos(Me.Handle, rect)
-        End Select
+        RestoreFormBounds(Me, "frmWinSizeEditor")
 
         'リストビューの列（ウィンドウサーチと同じ列）
         ' The column header text is the Item column name and the key of its width setting.
@@ -312,12 +286,7 @@ Public Class frmWinSizeEditor
             g_config.Tables("Startup").Rows(0)(String.Format("frmWinSizeEditor.{0}.Width", w_column.Text)) = w_column.Width
         Next w_column
 
-        Dim rect As Rectangle = g_window.GetNormalPos(Me.Handle)
-        g_config.Tables("Startup").Rows(0)("frmWinSizeEditor.WindowState") = CShort(WindowState)
-        g_config.Tables("Startup").Rows(0)("frmWinSizeEditor.Left") = rect.X
-        g_config.Tables("Startup").Rows(0)("frmWinSizeEditor.Top") = rect.Y
-        g_config.Tables("Startup").Rows(0)("frmWinSizeEditor.Width") = rect.Width
-        g_config.Tables("Startup").Rows(0)("frmWinSizeEditor.Height") = rect.Height
+        SaveFormBounds(Me, "frmWinSizeEditor")
         g_config.Tables("Startup").Rows(0)("frmWinSizeEditor.TopMost") = Me.chkTopMost.Checked
         g_config.Tables("Startup").Rows(0)("frmWinSizeEditor.RectProt") = Me.chkRectProt.Checked
     End Sub

@@ -1,8 +1,8 @@
 Option Explicit On
 
 ''' <summary>
-''' Shared helpers for paths, command lines, hotkeys and byte data; several depend on g_AppDataPath
-''' from mdlCommModule.
+''' Shared helpers for paths, command lines, hotkeys, byte data and form bounds; several depend
+''' on g_AppDataPath from mdlCommModule.
 ''' </summary>
 Module mdlCommFunctions
 
@@ -146,6 +146,58 @@ Module mdlCommFunctions
         Catch ex As System.ComponentModel.Win32Exception When Environment.OSVersion.Platform = PlatformID.Unix
             Process.Start("xdg-open", Chr(34) & Target & Chr(34))
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Restores a form's state and restore bounds saved under "{name}.WindowState", "{name}.Left",
+    ''' "{name}.Top", "{name}.Width" and "{name}.Height" in the Startup row.
+    ''' </summary>
+    Public Sub RestoreFormBounds(ByVal frm As Form, ByVal name As String)
+
+        ' WindowState is applied before the bounds, so each branch below knows whether the saved
+        ' rectangle is the live position or only the restore position.
+        frm.WindowState = g_config.Tables("Startup").Rows(0)(name & ".WindowState")
+        Dim rect As Rectangle = g_window.GetNormalPos(frm.Handle)
+        rect.X = g_config.Tables("Startup").Rows(0)(name & ".Left")
+        rect.Y = g_config.Tables("Startup").Rows(0)(name & ".Top")
+        rect.Width = g_config.Tables("Startup").Rows(0)(name & ".Width")
+        rect.Height = g_config.Tables("Startup").Rows(0)(name & ".Height")
+        Select Case frm.WindowState
+            Case FormWindowState.Normal
+                g_window.SetNormalPos(frm.Handle, rect)
+                '通常状態でタイトルバーが画面外だった場合、強制的に移動
+                If frm.Left < Screen.GetWorkingArea(frm).Left Then
+                    frm.Left = Screen.GetWorkingArea(frm).Left
+                End If
+                If frm.Top < Screen.GetWorkingArea(frm).Top Then
+                    frm.Top = Screen.GetWorkingArea(frm).Top
+                End If
+            Case Else
+                ' When maximized or minimized, Left and Top give the current position, not the
+                ' restore position. The saved rectangle is clamped instead, before it becomes the
+                ' restore bounds.
+                If rect.X < Screen.GetWorkingArea(frm).Left Then
+                    rect.X = Screen.GetWorkingArea(frm).Left
+                End If
+                If rect.Y < Screen.GetWorkingArea(frm).Top Then
+                    rect.Y = Screen.GetWorkingArea(frm).Top
+                End If
+                g_window.SetNormalPos(frm.Handle, rect)
+        End Select
+
+    End Sub
+
+    ''' <summary>
+    ''' Saves the restore bounds rather than the current bounds, so a maximized form keeps its
+    ''' normal size. RestoreFormBounds reads these values back.
+    ''' </summary>
+    Public Sub SaveFormBounds(ByVal frm As Form, ByVal name As String)
+        Dim rect As Rectangle = g_window.GetNormalPos(frm.Handle)
+        g_config.Tables("Startup").Rows(0)(name & ".WindowState") = CShort(frm.WindowState)
+        g_config.Tables("Startup").Rows(0)(name & ".Left") = rect.X
+        g_config.Tables("Startup").Rows(0)(name & ".Top") = rect.Y
+        g_config.Tables("Startup").Rows(0)(name & ".Width") = rect.Width
+        g_config.Tables("Startup").Rows(0)(name & ".Height") = rect.Height
     End Sub
 
     ''' <summary>
