@@ -148,17 +148,17 @@ static int attrs(Window w, XWindowAttributes *a)
     return w && XGetWindowAttributes(d, w, a) && !failed;
 }
 
-/* The whole window in root coordinates: from its outer corner, border included on every side. */
-static int root_rect(Window w, RECT *r)
+/* The whole window in root coordinates: from its outer corner, border included on every side.
+ * The window's attributes, read on the way, are left in a. */
+static int root_rect(Window w, XWindowAttributes *a, RECT *r)
 {
-    XWindowAttributes a;
     Window child;
     int x, y;
-    if (!attrs(w, &a) || !XTranslateCoordinates(d, w, root, 0, 0, &x, &y, &child) || failed) return 0;
-    r->left = x - a.border_width;
-    r->top = y - a.border_width;
-    r->right = r->left + a.width + 2 * a.border_width;
-    r->bottom = r->top + a.height + 2 * a.border_width;
+    if (!attrs(w, a) || !XTranslateCoordinates(d, w, root, 0, 0, &x, &y, &child) || failed) return 0;
+    r->left = x - a->border_width;
+    r->top = y - a->border_width;
+    r->right = r->left + a->width + 2 * a->border_width;
+    r->bottom = r->top + a->height + 2 * a->border_width;
     return 1;
 }
 
@@ -290,8 +290,9 @@ intptr_t SendMessageTimeoutA(void *h, int msg, intptr_t wp, intptr_t lp, int fla
 
 int GetWindowRect(void *h, RECT *r)
 {
+    XWindowAttributes a;
     if (!begin()) return 0;
-    int ok = root_rect(resolve(h), r);
+    int ok = root_rect(resolve(h), &a, r);
     end();
     return ok;
 }
@@ -301,7 +302,7 @@ int GetWindowInfo(void *h, WINDOWINFO *wi)
     XWindowAttributes a;
     if (!begin()) return 0;
     Window w = resolve(h);
-    int ok = attrs(w, &a) && root_rect(w, &wi->rcWindow);
+    int ok = root_rect(w, &a, &wi->rcWindow);
     if (ok) {
         wi->rcClient.left = wi->rcWindow.left + a.border_width;
         wi->rcClient.top = wi->rcWindow.top + a.border_width;
@@ -547,13 +548,13 @@ static int draw_argb(void *hdc, const uint32_t *px, int w, int h, int x, int y)
  * pixmap that holds its top-level window's content; a child is the part of it under the child. */
 int PrintWindow(void *h, void *hdc, int flags)
 {
-    XWindowAttributes a;
+    XWindowAttributes a, ta;
     RECT r, t;
     int ok = 0;
     (void)flags;
     if (!begin()) return 0;
     Window w = resolve(h), top = toplevel_of(w);
-    if (attrs(w, &a) && a.map_state == IsViewable && root_rect(w, &r) && root_rect(top, &t)) {
+    if (root_rect(w, &a, &r) && a.map_state == IsViewable && root_rect(top, &ta, &t)) {
         int x0 = r.left > t.left ? r.left - t.left : 0, y0 = r.top > t.top ? r.top - t.top : 0;
         int x1 = (r.right < t.right ? r.right : t.right) - t.left;
         int y1 = (r.bottom < t.bottom ? r.bottom : t.bottom) - t.top;
