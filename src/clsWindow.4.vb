@@ -35,6 +35,13 @@ Partial Public Class clsWindow
     End Sub
 
     ''' <summary>
+    ''' The window rectangle kept in a row of Item, in screen coordinates.
+    ''' </summary>
+    Private Shared Function RowRect(ByVal dr As DataRow) As Rectangle
+        Return Rectangle.FromLTRB(CInt(dr("Left")), CInt(dr("Top")), CInt(dr("Right")), CInt(dr("Bottom")))
+    End Function
+
+    ''' <summary>
     ''' Draws the row's window through PrintWindow into g at rect's size. Returns 0 on failure.
     ''' </summary>
     Public Function PrintWindowCapture(ByVal g As Graphics, ByVal rect As Rectangle, ByVal dr As DataRow) As Integer
@@ -75,7 +82,7 @@ Partial Public Class clsWindow
                 If CInt(dr("TreeLevel")) = 0 Then bottomZOrder = Math.Max(bottomZOrder, CInt(dr("ZOrder")))
                 If WinCaptureParm.CapZahyoMode = CAP_ZAHYO_MODE_SOT AndAlso _
                     Array.IndexOf(New String() {"Shell_TrayWnd", "Progman", "WorkerW", "Button"}, dr("ClassName").ToString) >= 0 Then Continue For
-                Dim r As Rectangle = Rectangle.FromLTRB(CInt(dr("Left")), CInt(dr("Top")), CInt(dr("Right")), CInt(dr("Bottom")))
+                Dim r As Rectangle = RowRect(dr)
                 range = If(range.IsEmpty, r, Rectangle.Union(range, r))
             Next
             Select Case WinCaptureParm.CapZahyoMode
@@ -111,7 +118,7 @@ Partial Public Class clsWindow
                 End Using
                 m_CaptureGraphics.CompositingMode = Drawing2D.CompositingMode.SourceCopy
                 For Each dr As DataRow In rows
-                    Dim r As Rectangle = Rectangle.FromLTRB(CInt(dr("Left")), CInt(dr("Top")), CInt(dr("Right")), CInt(dr("Bottom")))
+                    Dim r As Rectangle = RowRect(dr)
                     Dim part As Rectangle = Rectangle.Intersect(r, range)
                     If part.Width <= 0 OrElse part.Height <= 0 Then Continue For
                     part.Offset(-range.X, -range.Y)
@@ -129,7 +136,7 @@ Partial Public Class clsWindow
                 rct(0) = range
                 For n As Integer = 1 To offScreen.Count
                     Dim dr As DataRow = offScreen(n - 1)
-                    rct(n) = Rectangle.FromLTRB(CInt(dr("Left")), CInt(dr("Top")), CInt(dr("Right")), CInt(dr("Bottom")))
+                    rct(n) = RowRect(dr)
                     bmp(n) = New Bitmap(rct(n).Width, rct(n).Height, PixelFormat.Format32bppArgb)
                     Using g As Graphics = Graphics.FromImage(bmp(n))
                         PrintWindowCapture(g, rct(n), dr)
