@@ -13,7 +13,7 @@ install_missing() {
     command -v Xvfb >/dev/null || need+=(xvfb)
     command -v resgen >/dev/null || need+=(mono-devel)
     command -v gcc >/dev/null || need+=(gcc)
-    for p in libx11-dev libxres-dev libxfixes-dev libxcomposite-dev libxtst-dev libgdiplus x11-apps x11-utils xdotool; do
+    for p in libx11-dev libxres-dev libxfixes-dev libxcomposite-dev libxtst-dev libgdiplus x11-apps x11-utils xdotool xterm; do
         dpkg -s $p >/dev/null 2>&1 || need+=($p)
     done
     if [ ${#need[@]} -gt 0 ]; then

@@ -248,6 +248,9 @@ Partial Public Class clsWindow
                 End If
                 '望んだ高さと幅のトラッキング
                 SetWindowPosX2(TmpHwnd, dr, r1.Left, r1.Top, Width, Height)
+                ' The trim above leaves rFit False at the first row that differs, but the area has
+                ' been found and the window set to it.
+                Return True
             End If
 
             '特定を試みた領域が正しかったかどうか

@@ -203,4 +203,41 @@ Public Class CaptureTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AStretchEndsWhereTheWindowsContentEnds()
+        ' 40 lines in an xterm of 10 rows, with the cursor hidden: the content ends inside the range.
+        Using p As Process = StartWindow("xterm", "-geometry 60x10+100+100 -e sh -c ""seq 40; printf '\033[?25l'; exec sleep 600""", "XTerm")
+            Try
+                KeepSettings(Sub()
+                                 Dim fav As DataRow = g_config.Tables("Favorite").Rows(0)
+                                 fav("PTN2_FILTER") = "ProcessId = " & p.Id
+                                 fav("PTN2_FILTER_EX1") = "ProcessId = " & p.Id
+                                 fav("PTN2_ENABLE_EX1") = True
+                                 fav("PTN2_UNIT_HEIGHT_EX1") = 50
+                                 fav("PTN2_MAX_HEIGHT_EX1") = 2000
+                                 fav("PTN2_BAR_HEIGHT_EX1") = 6
+                                 fav("PTN2_COMP_RATE_HEIGHT_EX1") = 100
+                                 Startup("SAVE_DIR1_ENABLED") = True
+                                 Dim row As DataRow = g_window.Item.Select("ProcessId = " & p.Id)(0)
+                                 Dim height As Integer = row("Bottom") - row("Top")
+                                 ' Without an end the window would grow and shrink for ever: after a
+                                 ' minute the watchdog lowers the maximum so that the loop stops.
+                                 Dim timedOut As Boolean = False
+                                 Using watchdog As New Threading.Timer(Sub()
+                                                                           timedOut = True
+                                                                           g_window.WinCaptureParm.MaxHeightEx(1) = 0
+                                                                       End Sub, Nothing, 60000, Threading.Timeout.Infinite)
+                                     g_frmMainWindow.ExecCapture(fav("FavoriteId").ToString, "PTN2", Device("LClick", "ActiveFavorite:", "ActiveButton:"))
+                                 End Using
+                                 Assert.False(timedOut)
+                                 Using img As New Bitmap(g_window.WinCaptureParm.SaveFileName(1))
+                                     Assert.InRange(img.Height, height + 1, 1999)
+                                 End Using
+                             End Sub)
+            Finally
+                p.Kill()
+            End Try
+        End Using
+    End Sub
+
 End Class
