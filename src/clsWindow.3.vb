@@ -321,7 +321,7 @@ Partial Public Class clsWindow
                             dr.Item("StretchType") = "Move(Chain)"
                         Else
                             dr.Item("Stretch") = "Chain"
-                            dr.Item("StretchType") = "Stretch(Cain)+Move(Chain)"
+                            dr.Item("StretchType") = "Stretch(Chain)+Move(Chain)"
                         End If
                     End If
                 End If

@@ -687,10 +687,14 @@ Partial Public Class clsWindow
             SPath = iPath.Split("\"c)
         End If
         For i = 0 To SPath.Length - 1
-            ' A ".." segment clears itself and the segment before it. Empty segments are skipped
-            ' when the path is rebuilt.
+            ' A ".." segment clears itself and the nearest segment before it that is not yet
+            ' cleared. Empty segments are skipped when the path is rebuilt.
             If SPath(i).Equals("..") Then
-                SPath(i - 1) = String.Empty
+                Dim j As Integer = i - 1
+                Do While j > 0 AndAlso SPath(j).Length = 0
+                    j -= 1
+                Loop
+                SPath(j) = String.Empty
                 SPath(i) = String.Empty
             End If
             If SPath(i).Equals(".") Then
@@ -702,6 +706,8 @@ Partial Public Class clsWindow
                 oPath = Path.Combine(oPath, p)
             End If
         Next
+        ' A share path's leading "\\" was split into empty segments, so it is put back here.
+        If iPath.StartsWith("\\") Then oPath = "\\" & oPath
         ' Path.Combine("C:", "a") yields "C:a", so the separator after the drive is put back here.
         Return oPath.Replace(":", ":\")
     End Function

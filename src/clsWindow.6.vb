@@ -189,9 +189,9 @@ Partial Public Class clsWindow
         Dim wLPos1 As Integer = 0, wLPos2 As Integer = 0, wDX As Integer = 0, wDY As Integer = 0
         Try
             Pt = m_peace_bdt.Scan0
-            ' Both bounds are inclusive, so a 10 x 10 rect1 samples 11 x 11 = 121 pixels.
-            For wDX = rect1.Left To rect1.Right
-                For wDY = rect1.Top To rect1.Bottom
+            ' Right and Bottom lie just outside the rectangle, so a 10 x 10 rect1 samples 100 pixels.
+            For wDX = rect1.Left To rect1.Right - 1
+                For wDY = rect1.Top To rect1.Bottom - 1
                     ' Each pixel is 4 bytes stored blue, green, red, alpha. Alpha is never
                     ' compared.
                     wLPos1 = wDX * 4 + m_peace_bdt.Stride * wDY                                         ' 左を比較元とする

@@ -228,6 +228,8 @@ Partial Public Class clsWindow : Implements IDisposable
                         m_IconList.Images.Add(appIcon)
                         iIndex = m_IconList.Images.Count - 1
                     End If
+                    ' The shell made this icon handle for the call; the ImageList holds its own copy.
+                    DestroyIcon(m_shInfo.hIcon)
                     iHwnd = m_shInfo.iIcon
                 End If
             End If
@@ -263,6 +265,9 @@ Partial Public Class clsWindow : Implements IDisposable
         Dim myCur As New System.Windows.Forms.Cursor(cinfo.hCursor)
 
         GetIconInfoX(cinfo.hCursor, iinfo)
+        ' GetIconInfo makes the mask and color bitmaps for the caller, which must delete them.
+        DeleteObject(New IntPtr(iinfo.hbmMask))
+        DeleteObject(New IntPtr(iinfo.hbmColor))
 
         rect = New Rectangle(cinfo.Pos, myCur.Size)
 
@@ -489,6 +494,8 @@ Partial Public Class clsWindow : Implements IDisposable
             End If
 
 nexthwnd:
+            ' The process object of a top-level window is done with once its row is filled.
+            If proc IsNot Nothing Then proc.Dispose() : proc = Nothing
             ' get next window
             hWnd = GetWindowX(hWnd, GW_HWND.GW_HWNDNEXT)
         Loop

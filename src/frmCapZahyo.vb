@@ -131,7 +131,7 @@ Public Class frmCapZahyo
                 ' Corners are tested before edges because every corner point also passes an edge
                 ' test. Reordering these cases would turn corner drags into one-axis drags.
                 Select Case True
-                    Case m_DownPointC.X <= CLICK_POINT_MERG_TOPLEFT And m_DownPointC.Y <= CLICK_POINT_MERG_RIGHTDW
+                    Case m_DownPointC.X <= CLICK_POINT_MERG_TOPLEFT And m_DownPointC.Y <= CLICK_POINT_MERG_TOPLEFT
                         m_MouseMode = "size:左上"
                     Case m_DownPointC.X >= Width - CLICK_POINT_MERG_RIGHTDW And m_DownPointC.Y >= Height - CLICK_POINT_MERG_RIGHTDW
                         m_MouseMode = "size:右下"
@@ -220,7 +220,7 @@ Public Class frmCapZahyo
             Case String.Empty
                 Dim li_PointClient As Point = PointToClient(Cursor.Position)
                 Select Case True
-                    Case li_PointClient.X <= CLICK_POINT_MERG_TOPLEFT And li_PointClient.Y <= CLICK_POINT_MERG_RIGHTDW
+                    Case li_PointClient.X <= CLICK_POINT_MERG_TOPLEFT And li_PointClient.Y <= CLICK_POINT_MERG_TOPLEFT
                         Cursor = Cursors.SizeNWSE
                     Case li_PointClient.X >= Width - CLICK_POINT_MERG_RIGHTDW And li_PointClient.Y >= Height - CLICK_POINT_MERG_RIGHTDW
                         Cursor = Cursors.SizeNWSE

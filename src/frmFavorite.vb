@@ -529,7 +529,7 @@ Public Class frmFavorite
     ''' </summary>
     Private Sub btnDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDel.Click
         'お気に入りが１個の場合はエラー
-        If g_config.Tables("Favorite").Rows.Count <= 1 Then
+        If g_config.Tables("Favorite").Select().Length <= 1 Then
             MessageBox.Show("最後のお気に入りは削除できません。", "お気に入りの削除", _
             MessageBoxButtons.OK, MessageBoxIcon.Exclamation, _
             MessageBoxDefaultButton.Button1)
@@ -543,7 +543,7 @@ Public Class frmFavorite
         ' blocks the delete.
         For Each row_InputDevice As DataRow In g_config.Tables("InputDevice").Rows
             If row_InputDevice("ActionFavorite").ToString.Equals( _
-                    g_config.Tables("Favorite").Rows(Me.cboFavorite.SelectedIndex)("FavoriteId")) Then
+                    CType(Me.cboFavorite.SelectedItem, DataRowView)("FavoriteId")) Then
                 FavoriteIsRelated = True
             End If
         Next
@@ -562,7 +562,7 @@ Public Class frmFavorite
             ' the box also returns Cancel.
             If result <> Windows.Forms.DialogResult.Cancel Then
                 '削除してソートNOを再採番
-                g_config.Tables("Favorite").Rows(Me.cboFavorite.SelectedIndex).Delete()
+                CType(Me.cboFavorite.SelectedItem, DataRowView).Row.Delete()
 
                 ' Select leaves out rows marked deleted, so renumbering gives a gap-free sequence.
                 ' For example, deleting 2 from 1, 2, 3 leaves 1, 2.
@@ -570,7 +570,7 @@ Public Class frmFavorite
                 For i As Integer = 0 To foundRows.Length - 1
                     foundRows(i)("SORT_NO") = (i + 1)
                 Next
-                Me.cboFavorite.Text = g_config.Tables("Favorite").Rows(0)("FavoriteId").ToString
+                Me.cboFavorite.Text = foundRows(0)("FavoriteId").ToString
             End If
         End If
     End Sub
@@ -621,10 +621,10 @@ Public Class frmFavorite
                     Me.txtName.Focus()
                     Exit Sub
                 Else
-                    tgtRow = g_config.Tables("Favorite").Rows(Me.cboFavorite.SelectedIndex)
+                    tgtRow = CType(Me.cboFavorite.SelectedItem, DataRowView).Row
                 End If
             Else
-                tgtRow = g_config.Tables("Favorite").Rows(Me.cboFavorite.SelectedIndex)
+                tgtRow = CType(Me.cboFavorite.SelectedItem, DataRowView).Row
             End If
         End If
 
@@ -758,7 +758,7 @@ Public Class frmFavorite
 
         If Me.lblAdd.Visible = True Then
             'SORT_NOを最大に設定し、行追加する
-            tgtRow("SORT_NO") = g_config.Tables("Favorite").Rows.Count
+            tgtRow("SORT_NO") = CInt(g_config.Tables("Favorite").Compute("MAX(SORT_NO)", String.Empty)) + 1
             g_config.Tables("Favorite").Rows.Add(tgtRow)
         End If
 

@@ -46,8 +46,12 @@ Public Class frmMessageWindow
 
         ' The whole bitmap is cleared, so a longer previous message leaves no trace. Text is
         ' measured against the 600-pixel bitmap width, so the window never grows beyond it.
-        m_g.FillRectangle(New SolidBrush(bColor), New Rectangle(0, 0, 600, 600))
-        m_g.DrawString(MessageText, m_f, New SolidBrush(fColor), 0, 0, m_sf)
+        Using b As New SolidBrush(bColor)
+            m_g.FillRectangle(b, New Rectangle(0, 0, 600, 600))
+        End Using
+        Using b As New SolidBrush(fColor)
+            m_g.DrawString(MessageText, m_f, b, 0, 0, m_sf)
+        End Using
         Dim s As SizeF = m_g.MeasureString(MessageText, m_f, m_bmp.Width, m_sf)
 
         Me.Width = CInt(s.Width)
@@ -57,8 +61,8 @@ Public Class frmMessageWindow
         PictureBox1.Image = m_bmp
 
         ' Places the window in the bottom-right corner of the working area.
-        Me.Left = Screen.GetWorkingArea(Me).Width - Me.Width
-        Me.Top = Screen.GetWorkingArea(Me).Height - Me.Height
+        Me.Left = Screen.GetWorkingArea(Me).Right - Me.Width
+        Me.Top = Screen.GetWorkingArea(Me).Bottom - Me.Height
 
         If Not Me.Visible Then Me.Show()
 
@@ -74,15 +78,15 @@ Public Class frmMessageWindow
         m_MaxSec = Sec
         ' Set one above Sec because the immediate tick decrements before drawing. For Sec = 5 it
         ' shows 5 at once, then 4, 3, 2, 1, and captures on the next tick, about 5 seconds after
-        ' the start. Sec = 0 captures at once.
+        ' the start. Sec = 0 captures at once, and that tick stops the timer started here.
         m_Sec = Sec + 1
+
+        Timer1.Interval = 1000
+        Timer1.Start()
 
         ' Calling the tick directly shows the first count now instead of one interval later. It
         ' only counts down after TimerHotKeySet has set the mode to "Timer".
         Call Timer1_Tick(Nothing, Nothing)
-
-        Timer1.Interval = 1000
-        Timer1.Start()
 
     End Sub
 

@@ -332,6 +332,7 @@ Partial Public Class frmOption
             sender.SelectAll()
             sender.Focus()
         End If
+        Dialog.Dispose()
     End Sub
     ''' <summary>
     ''' ActivateBefore runs only while the flag is set, and the flag is cleared right after. Later

@@ -33,11 +33,14 @@ Public Class frmTestViewer
 
     ''' <summary>
     ''' Loads through a read-only stream that is closed before returning, so the file is not held
-    ''' open and TestCapture can delete it right after loading. A missing file throws.
+    ''' open and TestCapture can delete it right after loading. The image is copied into a new
+    ''' bitmap, which no longer needs the stream. A missing file throws.
     ''' </summary>
     Public Shared Function CreateImage(ByVal filename As String) As Image
         Dim fs As New FileStream(filename, FileMode.Open, FileAccess.Read)
-        Dim img As Image = Image.FromStream(fs)
+        Dim src As Image = Image.FromStream(fs)
+        Dim img As Image = New Bitmap(src)
+        src.Dispose()
         fs.Close()
 
         Return img

@@ -15,7 +15,7 @@ Partial Public Class frmWindowSearch
         nudTreeLevel.Tag = nudTreeLevel.Enabled
         btnCommit.Tag = btnCommit.Enabled
         btnClose.Tag = btnClose.Enabled
-        txtFilter.Tag = btnClose.Enabled
+        txtFilter.Tag = txtFilter.Enabled
 
         cbxCapZahyoMode.Enabled = False
         btnCheck.Enabled = False

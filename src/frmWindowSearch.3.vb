@@ -222,7 +222,6 @@ Partial Public Class frmWindowSearch
         Dim w_Filter As String() = New String(3) {}
         Try
             '結果格納
-            m_Result = Windows.Forms.DialogResult.OK
             m_TreeLevel = CInt(Me.nudTreeLevel.Value)
 
             '一旦現在のフィルタを退避
@@ -373,6 +372,8 @@ Partial Public Class frmWindowSearch
             m_CapZahyoBottom = CInt(Me.nudCapZahyoBottom.Value)
 
             '結果格納後終了
+            ' OK only now, after every filter has validated, so a failed commit leaves Cancel.
+            m_Result = Windows.Forms.DialogResult.OK
             Me.Close()
 
         Catch ex As Exception
@@ -565,15 +566,15 @@ Partial Public Class frmWindowSearch
             Dim item As ListViewItem = Me.lvWindow.Items.Item(rowIndex)
             Dim row As DataRow = g_window.Item.Select(String.Format("Row={0}", rowIndex), "")(0)
 
-            ' The coordinates are read before RegetWindowPoints. The list cells and the overlay
-            ' below use these earlier values, and only WindowState is taken after the refresh.
+            '2015/08/22 WindowState直前情報を再取得
+            g_window.RegetWindowPoints(row)
+
+            ' The coordinates are read after RegetWindowPoints, so the list cells and the overlay
+            ' below use the window's current position and size.
             Dim w_left As Integer = CInt(row.Item("Left"))
             Dim w_right As Integer = CInt(row.Item("Right"))
             Dim w_top As Integer = CInt(row.Item("Top"))
             Dim w_bottom As Integer = CInt(row.Item("Bottom"))
-
-            '2015/08/22 WindowState直前情報を再取得
-            g_window.RegetWindowPoints(row)
 
             '対象枠の値を再取得
             For w_TmpIndex As Integer = 0 To Me.lvWindow.Columns.Count - 1

@@ -284,6 +284,7 @@ Partial Public Class frmWindowSearch
         e.Graphics.FillRectangle(bak, e.Bounds)
         '文字を描く
         e.Graphics.DrawString(msg, e.Font, col, e.Bounds, sf)
+        sf.Dispose()
     End Sub
 
     ''' <summary>

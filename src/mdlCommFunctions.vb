@@ -28,10 +28,14 @@ Module mdlCommFunctions
 
         '"..\"が含まれている場合は、その手前のパスを削除する
         For i As Integer = 0 To oPath.Length - 1
-            ' A ".." segment blanks itself and the segment before it. For example, "C:\A\B\..\C"
-            ' becomes "C:", "A", "", "", "C".
+            ' A ".." segment blanks itself and the nearest segment before it that is not yet
+            ' blank. For example, "C:\A\B\..\C" becomes "C:", "A", "", "", "C".
             If oPath(i).Equals("..") Then
-                oPath(i - 1) = String.Empty
+                Dim j As Integer = i - 1
+                Do While j > 0 AndAlso oPath(j).Length = 0
+                    j -= 1
+                Loop
+                oPath(j) = String.Empty
                 oPath(i) = String.Empty
             End If
             If oPath(i).Equals(".") Then
@@ -51,6 +55,8 @@ Module mdlCommFunctions
 
         '上記手順でドライブ名から"\"が抜けるので、それを復活させる
         rtnPath = rtnPath.Replace(":", ":\")
+        ' A share path's leading "\\" was split into blank segments, so it is put back here.
+        If iPath.StartsWith("\\") Then rtnPath = "\\" & rtnPath
 
         Return rtnPath
 
@@ -214,11 +220,15 @@ Module mdlCommFunctions
 
         'ファイル選択ダイアログのオブジェクト作成
         Dim oPrgDlg As New OpenFileDialog
-        Dim oFile As New IO.FileInfo(oExePath)
+        Dim oFile As IO.FileInfo = Nothing
 
         'ファイル選択ダイアログのプロパティ設定
-        oPrgDlg.FileName = oFile.Name
-        oPrgDlg.InitialDirectory = oFile.DirectoryName
+        ' An empty box has no file to start from, and FileInfo would throw on the empty path.
+        If oExePath.Length > 0 Then
+            oFile = New IO.FileInfo(oExePath)
+            oPrgDlg.FileName = oFile.Name
+            oPrgDlg.InitialDirectory = oFile.DirectoryName
+        End If
 
         '[ファイルの種類]に表示するフィルタのセット
         oPrgDlg.Filter = "実行ファイル(*.exe)|*.exe|すべてのファイル(*.*)|*.*"
@@ -241,9 +251,9 @@ Module mdlCommFunctions
         '設定を反映
         If oPrgDlg.ShowDialog() = DialogResult.OK Then
 
-            ' The chosen path is written without quotes, followed by a space and the previous
-            ' arguments.
-            sender.Text = oPrgDlg.FileName & " " & oArg
+            ' The chosen path is quoted when it holds a space, so that DivCommandLine keeps it
+            ' whole, and is followed by a space and the previous arguments.
+            sender.Text = IIf(oPrgDlg.FileName.Contains(" "), Chr(34) & oPrgDlg.FileName & Chr(34), oPrgDlg.FileName) & " " & oArg
             sender.SelectAll()
             sender.Focus()
 

@@ -149,10 +149,11 @@ Module mdlCommModule
             IO.Directory.CreateDirectory(logPath)
         End If
 
-        Dim olog As New IO.StreamWriter(logName, True, System.Text.Encoding.Default)
-        ' WriteString is a composite format string, so literal braces must be doubled.
-        olog.WriteLine(String.Format(WriteString, Args))
-        olog.Close()
+        ' WriteString is a composite format string, so literal braces must be doubled. The writer
+        ' is closed even when the format throws, so the log file is not left locked.
+        Using olog As New IO.StreamWriter(logName, True, System.Text.Encoding.Default)
+            olog.WriteLine(String.Format(WriteString, Args))
+        End Using
 
     End Sub
 

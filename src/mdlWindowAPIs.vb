@@ -87,6 +87,7 @@ Module mdlWindowAPIs
     Public Declare Function GetCursorInfo Lib "user32" (ByRef pci As clsWindow.CURSORINFO) As Integer
     Public Declare Function GetIconInfo Lib "user32" (ByVal hIcon As IntPtr, ByRef piconinfo As clsWindow.ICONINFO) As Integer
     Public Declare Function DrawIcon Lib "user32" (ByVal hDC As IntPtr, ByVal X As Integer, ByVal Y As Integer, ByVal hIcon As IntPtr) As Integer
+    Public Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Integer
     Public Declare Function PrintWindow Lib "user32" (ByVal hWnd As IntPtr, ByVal hdcBlt As IntPtr, ByVal nFlags As Integer) As Integer
     Public Declare Function GetDC Lib "user32" (ByVal hWnd As IntPtr) As IntPtr
     Public Declare Function ReleaseDC Lib "user32" (ByVal hWnd As IntPtr, ByVal hDC As IntPtr) As Integer
@@ -94,6 +95,7 @@ Module mdlWindowAPIs
     Public Declare Function UnhookWindowsHookEx Lib "user32" (ByVal hhk As IntPtr) As Integer
     Public Declare Function CallNextHookEx Lib "user32" (ByVal hhk As IntPtr, ByVal nCode As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
     Public Declare Function GetPixel Lib "gdi32" (ByVal hdc As IntPtr, ByVal nXPos As Integer, ByVal nYPos As Integer) As Integer
+    Public Declare Function DeleteObject Lib "gdi32" (ByVal hObject As IntPtr) As Integer
     Public Declare Function DwmGetWindowAttribute Lib "dwmapi" (ByVal hwnd As IntPtr, ByVal dwAttribute As Integer, ByRef pvAttribute As RECT, ByVal cbAttribute As Integer) As Integer
     Public Declare Function DwmIsCompositionEnabled Lib "dwmapi" (ByRef pfEnabled As Integer) As Integer
     Public Declare Ansi Function GetModuleHandle Lib "kernel32" Alias "GetModuleHandleA" (ByVal lpModuleName As String) As IntPtr

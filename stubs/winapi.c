@@ -611,6 +611,10 @@ int GetIconInfo(void *icon, uint32_t *ii)
     return img != NULL;
 }
 
+/* GetIconInfo makes no bitmaps here, so there is nothing to delete: as Windows does for a NULL
+ * handle, this answers 0. */
+int DeleteObject(void *obj) { (void)obj; return 0; }
+
 int DrawIcon(void *hdc, int x, int y, void *icon)
 {
     int ok = 0;

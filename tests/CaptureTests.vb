@@ -116,6 +116,19 @@ Public Class CaptureTests
         Assert.EndsWith("001.JPG", MakeFileName(2))
     End Sub
 
+    <Fact>
+    Public Sub SavePathsDropOneFolderForEachParentSegmentAndKeepAShare()
+        KeepSettings(Sub()
+                         Startup("SAVE_DIR2_PATH") = ".\gone1\gone2\..\..\Up"
+                         Startup("SAVE_DIR2_SUBDIR") = String.Empty
+                         Dim folder As String = Path.GetDirectoryName(Path.GetFullPath(MakeFileName(2).Replace("\", "/")))
+                         Assert.Equal(Path.GetFullPath(Path.Combine(g_AppDataPath.Replace("\", "/"), "Up")), folder)
+                     End Sub)
+        Assert.DoesNotContain("gone", GetTruePath(".\gone1\gone2\..\..\Up"))
+        Assert.StartsWith("\\", g_window.GetTruePath("\\server\share\dir"))
+        Assert.StartsWith("\\", GetTruePath("\\server\share\dir"))
+    End Sub
+
     <Theory>
     <InlineData("DAY", -1, True)>
     <InlineData("DAY", 0, False)>
@@ -238,6 +251,25 @@ Public Class CaptureTests
                 p.Kill()
             End Try
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheStretchCompareSamplesOnlyItsRectangle()
+        ' Rows 0 to 2 are red, row 3 blue and row 4 green: the top three rows are red in full.
+        Dim bmp As New Bitmap(4, 5, Imaging.PixelFormat.Format32bppArgb)
+        For y As Integer = 0 To 4
+            For x As Integer = 0 To 3
+                bmp.SetPixel(x, y, If(y < 3, Color.Red, If(y = 3, Color.Blue, Color.Lime)))
+            Next
+        Next
+        Dim w As New clsWindow()
+        w.PeaceLock(bmp)
+        Try
+            Assert.True(w.PeaceCompare(IntPtr.Zero, New Rectangle(0, 0, 4, 3), New Rectangle(0, 0, 4, 3), 1, 100D, Color.Red.ToArgb, 0, "H", -1))
+        Finally
+            w.PeaceUnlock(bmp)
+            bmp.Dispose()
+        End Try
     End Sub
 
 End Class

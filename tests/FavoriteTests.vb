@@ -50,4 +50,32 @@ Public Class FavoriteTests
         Assert.Equal(FontStyle.Bold, g_window.GetFont(fav, 0).Style)
     End Sub
 
+    <Fact>
+    Public Sub TheFavoriteShownIsTheOneSavedAndDeletedWhenTheTableIsInAnotherOrder()
+        KeepSettings(Sub()
+                         Dim t As DataTable = g_config.Tables("Favorite")
+                         ' Added in the reverse of their SORT_NO order, so the selector lists Early first.
+                         For Each name As String In {"Late", "Early"}
+                             Dim r As DataRow = t.NewRow
+                             r.ItemArray = t.Rows(0).ItemArray
+                             r("FavoriteId") = name
+                             r("SORT_NO") = If(name = "Late", 99, 98)
+                             r("PTN0_TITLE") = name
+                             t.Rows.Add(r)
+                         Next
+                         InEditor(Sub(f)
+                                      f.cboFavorite.Text = "Late"
+                                      f.btnEdit.PerformClick()
+                                      f.txtTitlePTN0.Text = "Edited"
+                                      f.btnSave.PerformClick()
+                                      Assert.Equal("Edited", t.Select("FavoriteId = 'Late'")(0)("PTN0_TITLE"))
+                                      Assert.Equal("Early", t.Select("FavoriteId = 'Early'")(0)("PTN0_TITLE"))
+                                      AnswerMessageBox(DialogResult.OK)
+                                      f.btnDel.PerformClick()
+                                      Assert.Empty(t.Select("FavoriteId = 'Late'"))
+                                      Assert.Single(t.Select("FavoriteId = 'Early'"))
+                                  End Sub)
+                     End Sub)
+    End Sub
+
 End Class

@@ -40,6 +40,15 @@ Public Class MessageWindowTests
                                  Assert.Equal({2, 1}, counts)
                                  Assert.True(File.Exists(g_window.WinCaptureParm.SaveFileName(1)))
                                  Assert.False(g_frmMessageWindow.Visible)
+
+                                 ' With no seconds the capture runs at once, and only once.
+                                 g_config.Tables("Startup").Rows(0)("TIMER_SEC") = 0
+                                 g_window.WinCaptureParm.SaveFileName = New String(3) {}
+                                 Key("F9")
+                                 Assert.True(PumpUntil(Function() g_window.WinCaptureParm.SaveFileName(1) IsNot Nothing, 3000))
+                                 g_window.WinCaptureParm.SaveFileName(1) = Nothing
+                                 PumpUntil(Function() False, 2500)
+                                 Assert.Null(g_window.WinCaptureParm.SaveFileName(1))
                              End Sub)
             Finally
                 p.Kill()
