@@ -410,8 +410,9 @@ Partial Public Class clsWindow
                 Dim LayeredAttr As String = IIf(Convert.IsDBNull(r("LayeredAttr")), String.Empty, r("LayeredAttr").ToString)
                 Dim Capture As String = IIf(Convert.IsDBNull(r("Capture")), String.Empty, r("Capture").ToString)
 
-                ' Windows marked Capture = "This" are the capture subject and stay visible.
-                If Mode = "HIDE" AndAlso Capture <> "This" Then
+                ' Windows marked Capture = "This" are the capture subject, and those marked "Child"
+                ' hold it: both stay visible.
+                If Mode = "HIDE" AndAlso Capture <> "This" AndAlso Capture <> "Child" Then
                     Dim winLeft As Integer = r("Left")
                     Dim winTop As Integer = r("Top")
                     Dim winRight As Integer = r("Right")

@@ -623,8 +623,9 @@ nexthwnd:
     Public Function MakeSubQueryFilter(ByVal Row As Integer, ByVal Filter() As String, ByVal RoutePath As String, ByVal Column As String, ByVal ColType As String) As String
 
         ' Filter(0) holds the main expression and Filter(1) to Filter(3) hold the subqueries,
-        ' referenced as "{SQ1}.COLUMN" to "{SQ3}.COLUMN". Elements are changed in place, so the
-        ' caller sees the expanded strings even though the array is passed ByVal.
+        ' referenced as "{SQ1}.COLUMN" to "{SQ3}.COLUMN". Filter(Row) is changed in place, so the
+        ' caller sees the expanded string even though the array is passed ByVal; a subquery's
+        ' own text is put back after each reference to it.
         For i As Integer = 1 To 3
             Dim SQIndex As String = "{SQ" + i.ToString + "}"
 
@@ -634,9 +635,11 @@ nexthwnd:
 
                 ' RoutePath lists the subqueries already being expanded on this path. If {SQ1}
                 ' refers to {SQ2} and that refers back to {SQ1}, the result is "<Loop!>" instead
-                ' of endless recursion.
+                ' of endless recursion. A second reference to the same subquery beside the first
+                ' is not a loop, so each reference gets its own route and the subquery's own text.
                 If RoutePath.IndexOf(SQIndex) >= 0 Then Return "<Loop!>"
-                RoutePath += "/" + SQIndex
+                Dim route As String = RoutePath + "/" + SQIndex
+                Dim subQuery As String = Filter(i)
 
                 Dim ColName As String = String.Empty
                 Dim [Type] As String = String.Empty
@@ -656,16 +659,17 @@ nexthwnd:
                                 Char.IsNumber(Filter(Row).Substring(i2, 1)) Then
                                 Continue For
                             End If
-                            ColVal = MakeSubQueryFilter(i, Filter, RoutePath, ColName, [Type])
+                            ColVal = MakeSubQueryFilter(i, Filter, route, ColName, [Type])
                             complete = True
                             Exit For
                         Else
-                            ColVal = MakeSubQueryFilter(i, Filter, RoutePath, ColName, [Type])
+                            ColVal = MakeSubQueryFilter(i, Filter, route, ColName, [Type])
                             complete = True
                             Exit For
                         End If
                     End If
                 Next
+                Filter(i) = subQuery
                 ' Error markers from a nested call are passed up unchanged.
                 If ColVal.Equals("<Loop!>") OrElse ColVal.Equals("<NotFound-Columns!>") Then Return ColVal
 
@@ -690,7 +694,8 @@ nexthwnd:
             For Each storeRow As DataRow In Rows
                 If Not RetVals.Length = 0 Then RetVals += ","
                 If ColType.Equals("System.String") Then RetVals += "'"
-                RetVals += storeRow(Column).ToString()
+                ' A quote inside a string value is doubled, as the filter syntax wants.
+                RetVals += storeRow(Column).ToString().Replace("'", "''")
                 If ColType.Equals("System.String") Then RetVals += "'"
             Next
             If RetVals.Length > 0 Then

@@ -265,6 +265,9 @@ Public Class frmTestViewer
             ' runs.
             g_frmMessageWindow.HideMessage()
             g_window.WinCapture()
+            ' WinCapture writes no file when nothing is captured: there is then nothing to show,
+            ' and the viewer, never shown, is let go of with its window.
+            If Not File.Exists(g_window.WinCaptureParm.SaveFileName(1)) Then Me.Dispose() : Exit Sub
             picResult.Image = CreateImage(g_window.WinCaptureParm.SaveFileName(1))
             If Me.Visible = False Then
                 MyBase.Show()

@@ -40,6 +40,27 @@ Public Class CaptureTests
     End Sub
 
     <Fact>
+    Public Sub AControlIsCapturedWithItsWindowShown()
+        Using p As Process = StartWindow("xlogo", "-bg red -geometry 100x80+900+200", "XLogo")
+            Try
+                KeepSettings(Sub()
+                                 Dim fav As DataRow = g_config.Tables("Favorite").Rows(0)
+                                 fav("PTN3_TREE_LEVEL") = 1
+                                 fav("PTN3_FILTER") = "TreeLevel = 1 AND ProcessId = " & p.Id
+                                 Startup("SAVE_DIR1_ENABLED") = True
+                                 g_window.WinCaptureParm.SaveFileName = New String(3) {}
+                                 g_frmMainWindow.ExecCapture(fav("FavoriteId").ToString, "PTN3", Device("LClick", "ActiveFavorite:", "ActiveButton:"))
+                                 Using img As New Bitmap(g_window.WinCaptureParm.SaveFileName(1))
+                                     Assert.Equal(Color.Red.ToArgb, img.GetPixel(3, 3).ToArgb)
+                                 End Using
+                             End Sub)
+            Finally
+                p.Kill()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AFilterThatMatchesNothingSavesNoFile()
         Start()
         Dim fav As DataRow = g_config.Tables("Favorite").Rows(0)

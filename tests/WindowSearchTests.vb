@@ -20,6 +20,10 @@ Public Class WindowSearchTests
                         Next
                         ws.btnTest.PerformClick()
                         If g_frmTestViewer.Visible Then shown = New Bitmap(g_frmTestViewer.picResult.Image)
+                        ' A filter that matches nothing captures nothing, and there is nothing to show.
+                        ws.txtFilter.Text = "ProcessId = -1"
+                        ws.btnTest.PerformClick()
+                        Assert.False(g_frmTestViewer.Visible)
                         ws.btnClose.PerformClick()
                     End Sub
                 KeepSettings(Sub()

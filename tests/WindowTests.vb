@@ -28,7 +28,7 @@ Public Class WindowTests
     <Fact>
     Public Sub SubQueriesAreExpandedIntoTheMainFilter()
         Start()
-        Using p As Process = StartWindow("xlogo", "-geometry 90x80+40+600", "XLogo")
+        Using p As Process = StartWindow("xlogo", "-geometry 90x80+40+600 -title ""it's""", "XLogo")
             Try
                 g_window.GetWindows()
                 Dim q() As String = {"ProcessId = {SQ1}.PROCESSID", "ProcessId = " & p.Id, "", ""}
@@ -36,6 +36,9 @@ Public Class WindowTests
                 Assert.Equal("<Loop!>", g_window.MakeSubQueryFilter(0, {"Left = {SQ1}.LEFT", "Left = {SQ2}.LEFT", "Left = {SQ1}.LEFT", ""}, "", "", ""))
                 Assert.Equal("<NotFound-Columns!>", g_window.MakeSubQueryFilter(0, {"Left = {SQ1}.NOSUCH", "Left = 0", "", ""}, "", "", ""))
                 Assert.Equal("CLASSNAME IN (NULL)", g_window.MakeSubQueryFilter(0, {"ClassName IN ({SQ1}.CLASSNAME)", "Left = -12345", "", ""}, "", "", ""))
+                ' One subquery used twice is no loop, and a quote in a value is doubled.
+                Assert.Equal("PROCESSID = " & p.Id & " AND LEFT = 40", g_window.MakeSubQueryFilter(0, {"ProcessId = {SQ1}.PROCESSID AND Left = {SQ1}.LEFT", "ProcessId = " & p.Id, "", ""}, "", "", "").TrimEnd)
+                Assert.Equal("TITLE = 'it''s'", g_window.MakeSubQueryFilter(0, {"Title = {SQ1}.TITLE", "ProcessId = " & p.Id, "", ""}, "", "", "").TrimEnd)
             Finally
                 p.Kill()
             End Try
