@@ -215,6 +215,10 @@ Partial Public Class frmWindowSearch
         g_frmWindowSearch.Opacity = w_Opacity
         g_frmTestViewer.Opacity = w_OpacityViewer
 
+        ' The test read the window list anew, so the list is rebuilt from it: the list positions
+        ' must stay the rows' Row values that the list's menu and buttons look up.
+        RefleshWindow()
+
     End Sub
 
     Private Sub btnCommit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCommit.Click

@@ -18,7 +18,10 @@ Public Class WindowSearchTests
                         For Each item As ListViewItem In ws.lvWindow.Items
                             rows(item.SubItems(pid).Text) = item.BackColor
                         Next
+                        ' Tested at another level than searched: the list follows the windows tested.
+                        ws.nudTreeLevel.Value = 1
                         ws.btnTest.PerformClick()
+                        Assert.Equal(g_window.Item.Rows.Count, ws.lvWindow.Items.Count)
                         If g_frmTestViewer.Visible Then shown = New Bitmap(g_frmTestViewer.picResult.Image)
                         ' A filter that matches nothing captures nothing, and there is nothing to show.
                         ws.txtFilter.Text = "ProcessId = -1"
