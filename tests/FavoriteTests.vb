@@ -74,6 +74,11 @@ Public Class FavoriteTests
                                       f.btnDel.PerformClick()
                                       Assert.Empty(t.Select("FavoriteId = 'Late'"))
                                       Assert.Single(t.Select("FavoriteId = 'Early'"))
+                                      ' Mono leaves the answered box owned by the editor; it is let go of while the
+                                      ' editor's fonts still live, not by a finalizer when the run ends.
+                                      For Each box As Form In f.OwnedForms
+                                          box.Dispose()
+                                      Next
                                   End Sub)
                      End Sub)
     End Sub
