@@ -1,13 +1,7 @@
 Imports System.IO
-Imports System.IO.MemoryStream
 Imports System.Runtime.InteropServices
 Imports System.Drawing.Imaging
 Imports System.Windows.Forms
-Imports System.Drawing.Drawing2D.Matrix
-
-Imports LpRECT = actCapture.mdlWindowAPIs.RECT
-Imports LpWINDOWPLACEMENT = actCapture.mdlWindowAPIs.WINDOW_PLACEMENT
-Imports System.Drawing.Imaging.Encoder
 
 
 Partial Public Class clsWindow

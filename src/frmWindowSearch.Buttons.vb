@@ -1,5 +1,4 @@
 Imports System.ComponentModel
-Imports MyUtility
 
 
 Partial Public Class frmWindowSearch

@@ -1,5 +1,4 @@
 Imports System.Windows.Forms
-Imports ZSCL
 
 Partial Public Class frmWindowSearch
     Inherits System.Windows.Forms.Form
