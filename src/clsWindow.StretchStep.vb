@@ -21,10 +21,8 @@ Partial Public Class clsWindow
         Try
             WriteDebugLog("StretchControlSub-Start")
 
-            ' WIN_W holds the height step and WIN_H the width step: WIN_H is added to Width and
-            ' WIN_W to Height below.
-            Dim WIN_W As Integer = g_window.WinCaptureParm.UnitHeightEx(exNumber)
-            Dim WIN_H As Integer = g_window.WinCaptureParm.UnitWidthEx(exNumber)
+            Dim STEP_H As Integer = g_window.WinCaptureParm.UnitHeightEx(exNumber)
+            Dim STEP_W As Integer = g_window.WinCaptureParm.UnitWidthEx(exNumber)
             Dim MAX_H As Integer = g_window.WinCaptureParm.MaxHeightEx(exNumber)
             Dim MAX_W As Integer = g_window.WinCaptureParm.MaxWidthEx(exNumber)
             Dim BAR_H As Integer = g_window.WinCaptureParm.BarHeightEx(exNumber)
@@ -33,8 +31,8 @@ Partial Public Class clsWindow
             Dim MODE_W As Integer = g_window.WinCaptureParm.CompModeWidthEx(exNumber)
             Dim RATE_H As Decimal = g_window.WinCaptureParm.CompRateHeightEx(exNumber)
             Dim RATE_W As Decimal = g_window.WinCaptureParm.CompRateWidthEx(exNumber)
-            Dim MAX_D As Integer = g_window.WinCaptureParm.EndColorEx(exNumber)
-            Dim BAR_D As Integer = g_window.WinCaptureParm.DistanceEx(exNumber)
+            Dim END_COLOR As Integer = g_window.WinCaptureParm.EndColorEx(exNumber)
+            Dim DISTANCE As Integer = g_window.WinCaptureParm.DistanceEx(exNumber)
 
             Dim half_h As Integer = 0
             Dim half_w As Integer = 0
@@ -44,42 +42,42 @@ Partial Public Class clsWindow
                     If Width >= MAX_W Then
                         Return True
                     End If
-                    WIN_W = 0
+                    STEP_H = 0
                     ' A zero step means this dimension cannot grow, so there is nothing to test.
-                    If WIN_H = 0 Then
+                    If STEP_W = 0 Then
                         Return True
                     End If
                     ' The step must be wider than the bar so the compare strips left of the bar
                     ' are not empty.
-                    If WIN_H <= BAR_W Then
-                        WIN_H = BAR_W + 1
+                    If STEP_W <= BAR_W Then
+                        STEP_W = BAR_W + 1
                     End If
-                    ' WIN_H / 2 is a floating division, so an odd step rounds down, e.g. 21 gives
+                    ' STEP_W / 2 is a floating division, so an odd step rounds down, e.g. 21 gives
                     ' 10.
-                    half_w = CInt(Math.Floor(WIN_H / 2))
+                    half_w = CInt(Math.Floor(STEP_W / 2))
                 Case "H" '高さ方向に拡張できる場合
                     If Height >= MAX_H Then
                         Return True
                     End If
-                    WIN_H = 0
-                    If WIN_W = 0 Then
+                    STEP_W = 0
+                    If STEP_H = 0 Then
                         Return True
                     End If
-                    If WIN_W <= BAR_H Then
-                        WIN_W = BAR_H + 1
+                    If STEP_H <= BAR_H Then
+                        STEP_H = BAR_H + 1
                     End If
-                    half_h = CInt(Math.Floor(WIN_W / 2))
+                    half_h = CInt(Math.Floor(STEP_H / 2))
                 Case Else
                     Return True
             End Select
 
             ' Only one step is nonzero per mode, so only one dimension grows, clamped to its
             ' limit, e.g. 300 + 50 with a limit of 320 gives 320.
-            Width += WIN_H
+            Width += STEP_W
             If Width > MAX_W Then
                 Width = MAX_W
             End If
-            Height = Height + WIN_W
+            Height = Height + STEP_H
             If Height > MAX_H Then
                 Height = MAX_H
             End If
@@ -130,7 +128,7 @@ Partial Public Class clsWindow
                 End If
             Next
 
-            '親ダミー解除とwin_w,win_hで作った領域をリサイズ(大きなリサイズを防ぐため)
+            '親ダミー解除とSTEP_W,STEP_Hで作った領域をリサイズ(大きなリサイズを防ぐため)
             For i As Integer = 0 To treeLevel
                 SetWindowPosX2(iHwnd(i), dr_new(i), r_new(i).Left, r_new(i).Top, r_new(i).Right - r_new(i).Left, r_new(i).Bottom - r_new(i).Top)
             Next
@@ -138,9 +136,9 @@ Partial Public Class clsWindow
             'ビットマップにイメージを格納
             bmp = New Bitmap(Width, Height, Imaging.PixelFormat.Format24bppRgb)
             g = Graphics.FromImage(bmp)
-            Dim swBackup, shBackup As Integer
-            swBackup = CInt(dr("Right"))
-            shBackup = CInt(dr("Bottom"))
+            Dim rightBackup, bottomBackup As Integer
+            rightBackup = CInt(dr("Right"))
+            bottomBackup = CInt(dr("Bottom"))
             ' PrintWindowCapture reads the row's extent, so it temporarily gets the stretched size
             ' and then the saved values back.
             dr("Right") = r1.Left + Width
@@ -148,8 +146,8 @@ Partial Public Class clsWindow
             ' A 100 ms gap separates the resize from the capture.
             Threading.Thread.Sleep(100)
             Dim ProcOK As Integer = PrintWindowCapture(g, New Rectangle(r1.Left, r1.Top, Width, Height), dr)
-            dr("Right") = swBackup
-            dr("Bottom") = shBackup
+            dr("Right") = rightBackup
+            dr("Bottom") = bottomBackup
             ' On a failed capture the windows stay at the stretched size and the result still
             ' counts as fitted.
             If ProcOK = 0 Then
@@ -168,53 +166,53 @@ Partial Public Class clsWindow
             '   [END_COLOR] … 比較色情報
             '   [DISTANCE] … 端と端の部分でこの数の画素（BAR）数があれば、位置情報（画素情報）が決定されたことにする
             '                0:決定後の照合処理全体の処理移行を行う(全然対象にならない） 1:改段ごとに実施
-            If (WIN_H <> 0 AndAlso Width = MAX_W) OrElse (WIN_W <> 0 AndAlso Height = MAX_H) Then
+            If (STEP_W <> 0 AndAlso Width = MAX_W) OrElse (STEP_H <> 0 AndAlso Height = MAX_H) Then
                 addMode = True
                 rFit = True
             Else
                 'ビットマップの端をチェック(幅に対するチェック)
-                If WIN_H Then
+                If STEP_W Then
                     If MODE_W = 0 Then
                         ' Mode 0 compares two half-step strips left of the bar, above the bottom
                         ' bar, e.g. width 320, step 21, bar 17, half 10 gives x = 282 and x = 293.
-                        r = New Rectangle(Width - WIN_H - BAR_W, 0, half_w, Height - BAR_H)
+                        r = New Rectangle(Width - STEP_W - BAR_W, 0, half_w, Height - BAR_H)
                         r_cmp = New Rectangle(Width - half_w - BAR_W, 0, half_w, Height - BAR_H)
                     Else
-                        r = New Rectangle(Width - WIN_H - BAR_W, 0, WIN_H, Height - BAR_H)
+                        r = New Rectangle(Width - STEP_W - BAR_W, 0, STEP_W, Height - BAR_H)
                         r_cmp = r
                     End If
                     ' With only one step nonzero, rFit comes from exactly one of these two tests.
-                    rFit = PeaceCompare(TmpHwnd, r, r_cmp, MODE_W, RATE_W, MAX_D, BAR_D, StretchMode, WIN_H)
+                    rFit = PeaceCompare(TmpHwnd, r, r_cmp, MODE_W, RATE_W, END_COLOR, DISTANCE, StretchMode, STEP_W)
                 End If
                 'ビットマップの端をチェック(高さに対するチェック)
-                If WIN_W Then
+                If STEP_H Then
                     If MODE_H = 0 Then
-                        r = New Rectangle(0, Height - WIN_W - BAR_H, Width - BAR_W, half_h)
+                        r = New Rectangle(0, Height - STEP_H - BAR_H, Width - BAR_W, half_h)
                         r_cmp = New Rectangle(0, Height - half_h - BAR_H, Width - BAR_W, half_h)
                     Else
-                        r = New Rectangle(0, Height - WIN_W - BAR_H, Width - BAR_W, WIN_W)
+                        r = New Rectangle(0, Height - STEP_H - BAR_H, Width - BAR_W, STEP_H)
                         r_cmp = r
                     End If
-                    rFit = PeaceCompare(TmpHwnd, r, r_cmp, MODE_H, RATE_H, MAX_D, BAR_D, StretchMode, WIN_W)
+                    rFit = PeaceCompare(TmpHwnd, r, r_cmp, MODE_H, RATE_H, END_COLOR, DISTANCE, StretchMode, STEP_H)
                 End If
             End If
 
             'ビットマップの端が同じだったら縮小チェック実施
             If rFit Then
-                If WIN_H Then
+                If STEP_W Then
                     'ビットマップの幅が一番抵抗ないため
-                    Width = Width - CInt(IIf(addMode, BAR_W, WIN_H))
+                    Width = Width - CInt(IIf(addMode, BAR_W, STEP_W))
                     ' The width never shrinks below r2's width.
                     Do While Width > r2.Right - r2.Left
                         ' Column Width is compared with column Width + 1; while they match, the
                         ' edge moves in one pixel.
-                        r = New Rectangle(Width + 0, 0, 1, Height - BAR_H)
+                        r = New Rectangle(Width, 0, 1, Height - BAR_H)
                         If MODE_W = 0 Then
                             r_cmp = New Rectangle(Width + 1, 0, 1, Height - BAR_H)
                         Else
                             r_cmp = r
                         End If
-                        rFit = PeaceCompare(TmpHwnd, r, r_cmp, MODE_W, RATE_W, MAX_D, BAR_D, StretchMode, -1)
+                        rFit = PeaceCompare(TmpHwnd, r, r_cmp, MODE_W, RATE_W, END_COLOR, DISTANCE, StretchMode, -1)
                         If rFit = False Then
                             '比較結果が合わなければ今の位置(-1しちゃった分を戻すため、　barWidth を　足す)
                             Width = Width + BAR_W
@@ -224,18 +222,18 @@ Partial Public Class clsWindow
                         End If
                     Loop
                 End If
-                If WIN_W Then
+                If STEP_H Then
                     'ビットマップの高さで比較
-                    Height = Height - CInt(IIf(addMode, BAR_H, WIN_W))
+                    Height = Height - CInt(IIf(addMode, BAR_H, STEP_H))
                     ' The height never shrinks below r2's height.
                     Do While Height > r2.Bottom - r2.Top
-                        r = New Rectangle(0, Height + 0, Width - BAR_W, 1)
+                        r = New Rectangle(0, Height, Width - BAR_W, 1)
                         If MODE_H = 0 Then
                             r_cmp = New Rectangle(0, Height + 1, Width - BAR_W, 1)
                         Else
                             r_cmp = r
                         End If
-                        rFit = PeaceCompare(TmpHwnd, r, r_cmp, MODE_H, RATE_H, MAX_D, BAR_D, StretchMode, -1)
+                        rFit = PeaceCompare(TmpHwnd, r, r_cmp, MODE_H, RATE_H, END_COLOR, DISTANCE, StretchMode, -1)
                         If rFit = False Then
                             '比較結果が合わなければ今の位置(-1しちゃった分を戻すため、　barHeight を　足す)
                             Height = Height + BAR_H
