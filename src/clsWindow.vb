@@ -72,8 +72,7 @@ Partial Public Class clsWindow : Implements IDisposable
     Private _item_bk As DataTable
 
     Private Function GetPixelX(ByVal hdc As IntPtr, ByVal X As Integer, ByVal Y As Integer) As Integer
-        Dim ret As Integer = GetPixel(hdc, X, Y)
-        Return ret
+        Return GetPixel(hdc, X, Y)
     End Function
 
     ''' <summary>
@@ -300,8 +299,7 @@ Partial Public Class clsWindow : Implements IDisposable
 
         Do While Not hWnd.Equals(IntPtr.Zero)
 
-            Dim lcount As Integer = IsWindowVisibleX(hWnd)
-            If Not lcount.Equals(0) Then
+            If IsWindowVisibleX(hWnd) <> 0 Then
                 R = Item.NewRow()
 
                 ' Only top-level windows read process data; child levels inherit PID and the owner
@@ -326,7 +324,7 @@ Partial Public Class clsWindow : Implements IDisposable
                         R("IconHwnd") = hIcon
                         R("ProcessId") = PID
                         R("ParentHwnd") = System.DBNull.Value
-                        R("RootHwnd") = CType(hWnd.ToInt32, Object)
+                        R("RootHwnd") = hWnd.ToInt32
                         R("OwnerHwnd") = oHwnd.ToInt32
 
                         ' Windows of the process g_ApProsessId are left out of the list.
@@ -347,14 +345,14 @@ Partial Public Class clsWindow : Implements IDisposable
                         R("IconIndex") = System.DBNull.Value
                         R("IconHwnd") = System.DBNull.Value
                         R("ParentHwnd") = System.DBNull.Value
-                        R("RootHwnd") = CType(hWnd.ToInt32, Object)
+                        R("RootHwnd") = hWnd.ToInt32
                         R("OwnerHwnd") = oHwnd.ToInt32
                     End Try
                 Else
                     R("AppPath") = System.DBNull.Value
                     R("ProcessId") = PID
-                    R("ParentHwnd") = CType(pHwnd.ToInt32, Object)
-                    R("RootHwnd") = CType(rHwnd.ToInt32, Object)
+                    R("ParentHwnd") = pHwnd.ToInt32
+                    R("RootHwnd") = rHwnd.ToInt32
                     R("OwnerHwnd") = oHwnd.ToInt32
                 End If
 
@@ -425,10 +423,10 @@ Partial Public Class clsWindow : Implements IDisposable
                     R("WindowStyles") = System.DBNull.Value
                 End If
 
-                R("CurrentHwnd") = CType(hWnd.ToInt32, Object)
+                R("CurrentHwnd") = hWnd.ToInt32
                 R("ClassName") = GetClassNameX(hWnd)
-                R("TreeLevel") = CType(TreeLevel, Object)
-                R("ZOrder") = CType(iZOrderId, Object)
+                R("TreeLevel") = TreeLevel
+                R("ZOrder") = iZOrderId
 
                 R("Title") = GetText(hWnd)
 
@@ -513,9 +511,8 @@ nexthwnd:
 
         '- Getting values.
 
-        Dim place As WINDOW_PLACEMENT
         Dim TreeLevel As Integer = CType(dr("TreeLevel"), Integer)
-        Dim ZOrder As Integer = 0
+        Dim showCmd As Integer = 0
 
         Dim windowRect As New RECT
         Dim windowRectNormal As New RECT
@@ -524,26 +521,21 @@ nexthwnd:
 
         '----------Getting value
         Dim Code As Integer = -1
-        Dim rectpt As IntPtr
+        Dim rootHwnd As IntPtr
         Dim rectSize As Integer = Marshal.SizeOf(GetType(RECT))
 
         '- Getting Windows placement.
-        ' 16 bytes (LONG32) % 4 = 0 Alignment is held and GetWindowPlacement failed in WOW64.
-        ' So, Adjustment setting of 16 bytes.
-        place.Length = Marshal.SizeOf(GetType(WINDOW_PLACEMENT))
-
         ' A child takes its show state from its root window. In the minimized case the child's
         ' rectangle is the root's normal origin plus the child's own normal position.
         If TreeLevel > 0 Then
-            rectpt = New IntPtr(CType(dr("RootHwnd"), Integer))
-            Code = GetWindowPlacementX(rectpt, m_place)
+            rootHwnd = New IntPtr(CType(dr("RootHwnd"), Integer))
+            Code = GetWindowPlacementX(rootHwnd, m_place)
             If Code = 0 Then Return False
 
             ' Values retrieved with using GetWindowRect.
-            GetWindowRectX(rectpt, windowRect)
+            GetWindowRectX(rootHwnd, windowRect)
 
-            ' Top-level window?
-            ZOrder = m_place.ShowCmd
+            showCmd = m_place.ShowCmd
 
             windowRect.Left = m_place.rcNormalPosition.Left
             windowRect.Top = m_place.rcNormalPosition.Top
@@ -570,13 +562,12 @@ nexthwnd:
             windowRect.Left = 0
             windowRect.Top = 0
 
-            ' Top-level window?
-            ZOrder = m_place.ShowCmd
+            showCmd = m_place.ShowCmd
 
             ' A maximized window is replaced by the working area of the screen holding its centre.
             ' A rectangle from (-8,-8) to (1928,1048) centres at (960,520) and becomes that
             ' screen's working area.
-            If ZOrder = SW_SHOWMAXIMIZED Then
+            If showCmd = SW_SHOWMAXIMIZED Then
                 Dim cx As Integer = CInt((windowRectNormal.Left + windowRectNormal.Right) / 2)
                 Dim cy As Integer = CInt((windowRectNormal.Top + windowRectNormal.Bottom) / 2)
                 Dim w As System.Drawing.Rectangle = System.Windows.Forms.Screen.GetWorkingArea(New System.Drawing.Point(cx, cy))
@@ -588,7 +579,7 @@ nexthwnd:
 
         End If
 
-        Select Case ZOrder
+        Select Case showCmd
             Case SW_SHOWNORMAL
                 windowStatus = "Normal"
             Case SW_SHOWMINIMIZED
@@ -712,13 +703,13 @@ nexthwnd:
 
     Public Function SetReplaceFunction(ByVal FilterString As String) As String
 
-        Dim bl As Boolean = False
+        Dim inQuote As Boolean = False
         Dim FunctionName As String = String.Empty
 
-        Dim flg As Boolean = False
+        Dim textArgs As Boolean = False
 
         Dim iFrom As Integer = 0
-        Dim iLeftLen As Integer = 0
+        Dim iParen As Integer = 0
         Dim iTo As Integer = 0
 
         Dim MaxLen As Integer = FilterString.Length
@@ -733,35 +724,35 @@ nexthwnd:
                 c = FilterString.ToUpper.Substring(i, 1)
                 Select Case c
                     Case "'"
-                        bl = Not bl
+                        inQuote = Not inQuote
                         ' A quote inside a pending call marks its arguments as text, so they are
                         ' compared as strings. Otherwise they go through CInt, where 9 is less
                         ' than 10 although "9" sorts after "10" as text.
-                        If FunctionName.Length > 0 Then flg = True
+                        If FunctionName.Length > 0 Then textArgs = True
                     Case " ", ",", vbTab, vbCr, vbLf
                         Continue For
                     Case "("
-                        If bl Then Continue For
+                        If inQuote Then Continue For
                         ' Keeps the position of the latest "("; setting iTo back to zero marks the
                         ' parenthesis as open.
-                        iLeftLen = i : iTo = 0
+                        iParen = i : iTo = 0
                     Case ")"
                         ' Quoted text and parentheses outside a call pass through unchanged.
-                        If bl OrElse FunctionName.Length = 0 Then Continue For
+                        If inQuote OrElse FunctionName.Length = 0 Then Continue For
                         iTo = i
                         Dim RetValue As String = ""
                         For Each v As String In _
-                            FilterString.Substring(iLeftLen + 1, iTo - iLeftLen - 1).Split(",")
+                            FilterString.Substring(iParen + 1, iTo - iParen - 1).Split(",")
                             If RetValue.Length = 0 Then
                                 RetValue = v
                             ElseIf FunctionName = "MAX" OrElse FunctionName = "GREATEST" Then
-                                If flg Then
+                                If textArgs Then
                                     If RetValue < v Then RetValue = v
                                 Else
                                     If CInt(RetValue) < CInt(v) Then RetValue = v
                                 End If
                             ElseIf FunctionName = "MIN" OrElse FunctionName = "LEAST" Then
-                                If flg Then
+                                If textArgs Then
                                     If RetValue > v Then RetValue = v
                                 Else
                                     If CInt(RetValue) > CInt(v) Then RetValue = v
@@ -778,9 +769,9 @@ nexthwnd:
                             FilterString = FilterString.Substring(0, iFrom) & RetValue & _
                                 FilterString.Substring(iTo + 1, MaxLen - iTo - 1)
                         End If
-                        FunctionName = "" : iFrom = 0 : flg = False
+                        FunctionName = "" : iFrom = 0 : textArgs = False
                     Case Else
-                        If FunctionName = "" AndAlso bl = False AndAlso _
+                        If FunctionName = "" AndAlso inQuote = False AndAlso _
                             Char.IsLetter(c) Then
 
                             ' The name must be followed by at least one more character, so a name
@@ -790,19 +781,19 @@ nexthwnd:
                                 FunctionName = "MAX"
                                 ' Skips the rest of the name; the loop step adds the last
                                 ' character.
-                                iFrom = i : flg = False : i += 2
+                                iFrom = i : textArgs = False : i += 2
                             ElseIf i + 3 < FilterString.Length AndAlso _
                                 FilterString.ToUpper.Substring(i, 3) = "MIN" Then
                                 FunctionName = "MIN"
-                                iFrom = i : flg = False : i += 2
+                                iFrom = i : textArgs = False : i += 2
                             ElseIf i + 8 < FilterString.Length AndAlso _
                                 FilterString.ToUpper.Substring(i, 8) = "GREATEST" Then
                                 FunctionName = "GREATEST"
-                                iFrom = i : flg = False : i += 7
+                                iFrom = i : textArgs = False : i += 7
                             ElseIf i + 5 < FilterString.Length AndAlso _
                                 FilterString.ToUpper.Substring(i, 5) = "LEAST" Then
                                 FunctionName = "LEAST"
-                                iFrom = i : flg = False : i += 4
+                                iFrom = i : textArgs = False : i += 4
                             Else
                                 FunctionName = ""
                             End If
@@ -810,7 +801,7 @@ nexthwnd:
                             ' A letter cancels a pending name unless a "(" has been seen and no
                             ' ")" since, so a word that merely begins with MAX or MIN is not
                             ' rewritten.
-                            If Not (iLeftLen > 0 And iTo = 0) Then FunctionName = ""
+                            If Not (iParen > 0 And iTo = 0) Then FunctionName = ""
                         End If
                 End Select
             Next
