@@ -331,17 +331,17 @@ Partial Public Class clsWindow
                     For n As Integer = 1 To bmp.Length - 1
                         If rct(n).X <= i AndAlso i < rct(n).Right AndAlso rct(n).Y <= j AndAlso j < rct(n).Bottom Then
                             If CInt(dr(n - 1)("TreeLevel")) = 0 Then
-                                Dim ChildFlag As Boolean = False
+                                Dim onScreen As Boolean = False
                                 For Each rc In m_ScreenRect
                                     If rc.X <= i AndAlso i < rc.Right AndAlso rc.Y <= j AndAlso j < rc.Bottom Then
-                                        ChildFlag = True
+                                        onScreen = True
                                         Exit For
                                     End If
                                 Next
                                 ' A top-level pixel inside any m_ScreenRect sets idx back to 0,
                                 ' which also discards earlier matches. The canvas pixel is kept
                                 ' unless a later entry claims it.
-                                If ChildFlag Then
+                                If onScreen Then
                                     idx = 0
                                 Else
                                     idx = n
@@ -538,8 +538,7 @@ Partial Public Class clsWindow
             If Mode = "Normal" & ChrW(&H21D2) & "Minimized" AndAlso _
                 r("WindowState").ToString.Equals("Minimized" & ChrW(&H21D2) & "Normal") Then
                 GetWindowPlacementX(hWnd, m_place)
-                ' 2 is SW_SHOWMINIMIZED.
-                m_place.ShowCmd = 2
+                m_place.ShowCmd = mdlWindowAPIs.SW_SHOWMINIMIZED
                 SetWindowPlacementX(hWnd, m_place)
                 r("WindowState") = "Minimized"
                 restoredCount += 1
