@@ -275,10 +275,6 @@ Module mdlCommFunctions
     Public Function GetHotKeyName(ByVal iHotKeyData As Integer, ByVal ModifierKeys As Keys) As String
 
         'キーコード→文字列
-        Dim cultinfo As System.Globalization.CultureInfo = _
-            New System.Globalization.CultureInfo("ja-JP", True)
-
-        Dim rtnVal As String
         Dim HotKeyName As String = String.Empty
 
         'キーコードとして取得する
@@ -321,12 +317,8 @@ Module mdlCommFunctions
                 'キーコードの名前を求める
                 HotKeyName = HotKeyName & oHotKey.ToString
         End Select
-        '残ったキーコードを削除
-        oHotKey = oHotKey - oHotKey
 
-        rtnVal = HotKeyName
-
-        Return rtnVal
+        Return HotKeyName
 
     End Function
 
@@ -339,9 +331,6 @@ Module mdlCommFunctions
     Public Function GetHotKeyData(ByVal HotKeyName As String) As Keys
 
         '文字列→キーコード
-        Dim cultinfo As System.Globalization.CultureInfo = _
-            New System.Globalization.CultureInfo("ja-JP", True)
-
         Dim rtnVal As Keys = Keys.None
         If HotKeyName.Length = 0 Then
             Return rtnVal

@@ -284,8 +284,8 @@ Module mdlCommModule
 
         Dim fs As New FileStream(m_ConfigName, FileMode.Open, FileAccess.Read)
         '復号用のオブジェクトを作成する
-        Dim encryptor As ICryptoTransform = rngkey.CreateDecryptor()
-        Dim cs As New CryptoStream(fs, encryptor, CryptoStreamMode.Read)
+        Dim decryptor As ICryptoTransform = rngkey.CreateDecryptor()
+        Dim cs As New CryptoStream(fs, decryptor, CryptoStreamMode.Read)
         Dim ms As New MemoryStream()
         Dim mdata As Byte() = New Byte(1023) {}
 
@@ -309,7 +309,7 @@ Module mdlCommModule
 
             ms.Close()
             cs.Close()
-            encryptor.Dispose()
+            decryptor.Dispose()
 
             fs.Close()
             Return True
@@ -449,8 +449,6 @@ Module mdlCommModule
         Dim ErrCapt As String = "actCapture Startup Error!"
 
         'メンバにアセンブリ情報を代入
-        Dim exeAsm As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
-
         g_VersionInfo = FileVersionInfo.GetVersionInfo(EXEFullName)
         g_LastUpd = IO.File.GetLastWriteTime(EXEFullName)
 
