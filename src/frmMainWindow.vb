@@ -64,7 +64,6 @@ Public Class frmMainWindow
         ' The current FavoriteId must match a Favorite row, because drFav(0) is read without a
         ' length check.
         Dim drFav() As DataRow = g_config.Tables("Favorite").Select(String.Format("FavoriteId='{0}'", Replace(FavoriteId, "'", "''")))
-        Dim vp As String
 
         ShowText(lblPTN0, m_ttPTN0, drFav(0)("PTN0_TITLE").ToString)
         ShowText(lblPTN1, m_ttPTN1, drFav(0)("PTN1_TITLE").ToString)
@@ -180,15 +179,14 @@ Public Class frmMainWindow
             RemoveHandler mniScreen.MenuItems(ix).Click, AddressOf mniScreen_Click
             mniScreen.MenuItems.Remove(mniScreen.MenuItems(ix))
         Next
-        vp = Screen.FromControl(Me).DeviceName
+        Dim barScreen As String = Screen.FromControl(Me).DeviceName
 
-        Dim arr() As Screen = Screen.AllScreens
-        For Each sc As Screen In arr
+        For Each sc As Screen In Screen.AllScreens
             Dim mi As New MenuItem
             Dim name As String = sc.DeviceName
             mi.Text = name
             ' No screen is checked while the bar is hidden.
-            mi.Checked = (mniScreenHide.Checked = False And name = vp)
+            mi.Checked = (mniScreenHide.Checked = False And name = barScreen)
             AddHandler mi.Click, AddressOf mniScreen_Click
             mniScreen.MenuItems.Add(mi)
         Next
@@ -351,14 +349,14 @@ Public Class frmMainWindow
                     ' capture above.
                     For Each dr As DataRow In g_window.Item.Select(strFilter(0), "Row ASC")
                         If dr("Stretch").ToString = "None" Then
-                            Dim lw As IntPtr = New IntPtr(CInt(dr("RootHwnd")))
-                            Dim streatch As String
+                            Dim rootHwnd As IntPtr = New IntPtr(CInt(dr("RootHwnd")))
+                            Dim captureState As String
                             If CInt(dr("TreeLevel")) > 0 Then
-                                streatch = g_window.Item.Select(String.Format("CurrentHwnd={0}", lw))(0)("Capture").ToString
+                                captureState = g_window.Item.Select(String.Format("CurrentHwnd={0}", rootHwnd))(0)("Capture").ToString
                             Else
-                                streatch = dr("Capture").ToString
+                                captureState = dr("Capture").ToString
                             End If
-                            If streatch <> "None" Then
+                            If captureState <> "None" Then
                                 dr("Stretch") = "EX" & exf.ToString
                             End If
                         End If
@@ -609,9 +607,9 @@ Public Class frmMainWindow
                  Handles lblPTN1.MouseUp, lblPTN2.MouseUp, lblPTN3.MouseUp, _
                          lblPTN0.MouseUp, lblPTN5.MouseUp, lblPTN4.MouseUp
 
-        ' 44 is the Keys.PrintScreen code, so the name contains "PrintScreen". It is rewritten as
+        ' The name is built for PrintScreen, so it contains "PrintScreen". It is rewritten as
         ' "LClick" or "RClick" to look up the InputDevice row for mouse clicks.
-        Dim HotKeyName As String = GetHotKeyName(Control.ModifierKeys + 44, Control.ModifierKeys)
+        Dim HotKeyName As String = GetHotKeyName(Control.ModifierKeys + Keys.PrintScreen, Control.ModifierKeys)
         If e.Button = Windows.Forms.MouseButtons.Left Then
             HotKeyName = HotKeyName.Replace("PrintScreen", "LClick")
         Else
@@ -712,12 +710,8 @@ Public Class frmMainWindow
 
     Private Sub mniScreen_Click(sender As Object, e As EventArgs)
         Dim name As String = CType(sender, MenuItem).Text
-        Dim arr() As Screen = Screen.AllScreens
-        For Each sc As Screen In arr
-            Dim mi As New MenuItem
-            Dim sn As String = sc.DeviceName
-            ' mi is a fresh, unchecked item, so only the device name decides the match.
-            If mi.Checked = False AndAlso sn = name Then
+        For Each sc As Screen In Screen.AllScreens
+            If sc.DeviceName = name Then
                 ' Moves the bar to the top-left corner of that screen's working area.
                 Me.Location = sc.WorkingArea.Location
                 Exit For
