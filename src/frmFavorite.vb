@@ -117,21 +117,21 @@ Public Class frmFavorite
     ''' PropertyName must be exactly "BackColor" or "ForeColor". Any other value shows no dialog and
     ''' changes nothing.
     ''' </summary>
-    Private Sub OpenColorDialog(ByRef e As TextBox, ByVal PropertyName As String)
+    Private Sub OpenColorDialog(ByRef txt As TextBox, ByVal PropertyName As String)
         Dim dialogColor As New ColorDialog()
 
         If PropertyName.Equals("BackColor") Then
             ' Starts the dialog on the current color, so a Cancel leaves the text box as it was.
-            dialogColor.Color = e.BackColor
+            dialogColor.Color = txt.BackColor
             If dialogColor.ShowDialog() = DialogResult.OK Then
-                e.BackColor = dialogColor.Color
+                txt.BackColor = dialogColor.Color
             End If
         End If
 
         If PropertyName.Equals("ForeColor") Then
-            dialogColor.Color = e.ForeColor
+            dialogColor.Color = txt.ForeColor
             If dialogColor.ShowDialog() = DialogResult.OK Then
-                e.ForeColor = dialogColor.Color
+                txt.ForeColor = dialogColor.Color
             End If
         End If
 
@@ -142,14 +142,14 @@ Public Class frmFavorite
     ''' The chosen font is applied to the text box only on OK. btnSave later reads its name, size
     ''' and style back from the text box.
     ''' </summary>
-    Private Sub OpenFontDialog(ByRef e As TextBox)
+    Private Sub OpenFontDialog(ByRef txt As TextBox)
         Dim dialogFont As New FontDialog()
 
         '現在の設定を表示
-        dialogFont.Font = e.Font
+        dialogFont.Font = txt.Font
         ' The color is passed in but never read back, because ShowColor is off and text color has
         ' its own dialog.
-        dialogFont.Color = e.ForeColor
+        dialogFont.Color = txt.ForeColor
 
         'フォントサイズ
         dialogFont.MaxSize = 16
@@ -167,7 +167,7 @@ Public Class frmFavorite
         dialogFont.AllowVectorFonts = True '固定済みベクトルの表示
 
         If dialogFont.ShowDialog() = DialogResult.OK Then
-            e.Font = dialogFont.Font
+            txt.Font = dialogFont.Font
         End If
 
         dialogFont.Dispose()
