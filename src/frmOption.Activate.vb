@@ -366,32 +366,32 @@ Partial Public Class frmOption
         If m.Msg = WM_KEYUP OrElse m.Msg = WM_SYSKEYUP Then
             ' Joins the virtual key code with the modifier flags. For example, PrintScreen (&H2C)
             ' held with Ctrl (&H20000) gives &H2002C, which is Keys.Control Or Keys.PrintScreen.
-            Dim e As Keys = CType(m.WParam.ToInt32 + Control.ModifierKeys, Keys)
+            Dim keyData As Keys = CType(m.WParam.ToInt32 + Control.ModifierKeys, Keys)
             Select Case m.WParam.ToInt32
-                Case &H2C 'PrintScreen
+                Case Keys.PrintScreen
                     ' When the form cannot take focus, nothing is captured and the message goes to
                     ' the base handler.
                     If Me.CanFocus = False Then
 
                     ElseIf Me.cbxKeys.Focused Then
-                        cbxKeys.Text = GetHotKeyName(e, Control.ModifierKeys)
+                        cbxKeys.Text = GetHotKeyName(keyData, Control.ModifierKeys)
                         cbxKeys.SelectAll()
                         ' Returning True consumes the key, so the field shows only the hotkey name
                         ' and the key is not handled again.
                         Return True
 
                     ElseIf Me.txtKeyTimerReset.Focused Then
-                        txtKeyTimerReset.Text = GetHotKeyName(e, Control.ModifierKeys)
+                        txtKeyTimerReset.Text = GetHotKeyName(keyData, Control.ModifierKeys)
                         txtKeyTimerReset.SelectAll()
                         Return True
 
                     ElseIf Me.txtKeyTimerReady.Focused Then
-                        txtKeyTimerReady.Text = GetHotKeyName(e, Control.ModifierKeys)
+                        txtKeyTimerReady.Text = GetHotKeyName(keyData, Control.ModifierKeys)
                         txtKeyTimerReady.SelectAll()
                         Return True
 
                     ElseIf Me.txtKeyTimerCancel.Focused Then
-                        txtKeyTimerCancel.Text = GetHotKeyName(e, Control.ModifierKeys)
+                        txtKeyTimerCancel.Text = GetHotKeyName(keyData, Control.ModifierKeys)
                         txtKeyTimerCancel.SelectAll()
                         Return True
 

@@ -443,9 +443,9 @@ Partial Public Class frmOption
 
         ' Only the first selected item is removed, even when several items are selected.
         If (lvKeys.SelectedItems.Count() > 0) Then
-            Dim intB As Integer = lvKeys.SelectedItems(0).Index
-            If (intB > -1) Then
-                lvKeys.Items.RemoveAt(intB)
+            Dim index As Integer = lvKeys.SelectedItems(0).Index
+            If (index > -1) Then
+                lvKeys.Items.RemoveAt(index)
             End If
         End If
 

@@ -1,8 +1,6 @@
 Partial Public Class frmOption
     Inherits System.Windows.Forms.Form
 
-    'Wird vom Windows Form-Designer benötigt.
-
     '******************************************************************************
     'Public Properties
     Public ActiveBefore As Boolean = False

@@ -115,7 +115,7 @@ SelectNew:
         If cbxKeyFavorite.Text.Length > 0 Then
             ' Stays True for "ActiveFavorite:" and when the ID matches zero or several rows; in
             ' those cases only the bare BTN0: to BTN5: labels are offered.
-            Dim Both As Boolean = True
+            Dim bareLabels As Boolean = True
             Select Case cbxKeyFavorite.Text
                 Case "ActiveFavorite:"
                 Case Else
@@ -131,10 +131,10 @@ SelectNew:
                         cbxKeyButton.Items.Add("BTN3:" & Favs(0).Item("PTN3_TITLE").ToString)
                         cbxKeyButton.Items.Add("BTN4:" & Favs(0).Item("PTN4_TITLE").ToString)
                         cbxKeyButton.Items.Add("BTN5:" & Favs(0).Item("PTN5_TITLE").ToString)
-                        Both = False
+                        bareLabels = False
                     End If
             End Select
-            If Both Then
+            If bareLabels Then
                 Me.cbxKeyButton.Items.Add("BTN0:")
                 Me.cbxKeyButton.Items.Add("BTN1:")
                 Me.cbxKeyButton.Items.Add("BTN2:")
