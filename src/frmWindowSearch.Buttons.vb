@@ -513,7 +513,7 @@ Partial Public Class frmWindowSearch
         m_endColorBtn = DirectCast(sender, Button)
         ' The page is chosen by the button name. Any name containing "Ex1" after the first
         ' character maps to tpEx1Option, and everything else maps to tpEx2Option.
-        Dim tp As TabPage = CType(IIf(CInt(IIf(m_endColorBtn.Name.IndexOf("Ex1") > 0, 1, 2)) = 1, Me.tpEx1Option, Me.tpEx2Option), TabPage)
+        Dim tp As TabPage = CType(IIf(m_endColorBtn.Name.IndexOf("Ex1") > 0, Me.tpEx1Option, Me.tpEx2Option), TabPage)
         Dim pos As Point = Nothing
         pos.X = m_endColorBtn.Left
         ' This places the menu just below the button, in the tab page's coordinates.

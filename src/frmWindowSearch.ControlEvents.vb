@@ -46,14 +46,13 @@ Partial Public Class frmWindowSearch
     Private Sub cmnEndColorDialog_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnEndColorDialog.Click
         ' Any name that does not contain "Ex1" after its first character maps to Ex2.
         ' m_endColorBtn must already be set before this runs.
-        Dim lb As Label = DirectCast(IIf(CInt(IIf(m_endColorBtn.Name.IndexOf("Ex1") > 0, 1, 2)) = 1, lblEndColorEx1, lblEndColorEx2), Label)
+        Dim lb As Label = DirectCast(IIf(m_endColorBtn.Name.IndexOf("Ex1") > 0, lblEndColorEx1, lblEndColorEx2), Label)
         OpenColorDialog(lb, "BackColor")
     End Sub
 
     Private Sub cmnEndColorPicker_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnEndColorPicker.Click
-        Dim useEx As Integer = CInt(IIf(m_endColorBtn.Name.IndexOf("Ex1") > 0, 1, 2))
         '色の選択を開始する
-        m_endColorEx = useEx
+        m_endColorEx = CInt(IIf(m_endColorBtn.Name.IndexOf("Ex1") > 0, 1, 2))
         ' Clears the previous pick so the timer-driven picker starts from (0,0) with Transparent
         ' as the current colour.
         m_curPoint = New Point(0, 0)
@@ -325,7 +324,7 @@ Partial Public Class frmWindowSearch
         Dim chk As CheckBox = DirectCast(sender, CheckBox)
         ' Ex1 or Ex2 is chosen by comparing with chkEnableEx1's name. Any other sender is treated
         ' as Ex2.
-        Dim ord As ComboBox = DirectCast(IIf(CInt(IIf(chk.Name.Equals(chkEnableEx1.Name), 1, 2)) = 1, cbxOrderEx1, cbxOrderEx2), ComboBox)
+        Dim ord As ComboBox = DirectCast(IIf(chk.Name.Equals(chkEnableEx1.Name), cbxOrderEx1, cbxOrderEx2), ComboBox)
 
         If (chk.Checked) Then
             ' The warning appears only when the box is checked, ActiveBefore is False, it has not
@@ -429,10 +428,10 @@ Partial Public Class frmWindowSearch
         Dim ed As NumericUpDown = DirectCast(IIf(idx = 1, nudDistanceEx1, nudDistanceEx2), NumericUpDown)
         Dim eb As Button = DirectCast(IIf(idx = 1, btnEndColorEx1, btnEndColorEx2), Button)
 
-        ' Equivalent to hh Or hw. The end-colour label, distance and button are usable only when
-        ' either direction has an active compensation mode.
-        ez.Enabled = If(hh, True, hw)
-        ed.Enabled = If(hh, True, hw)
-        eb.Enabled = If(hh, True, hw)
+        ' The end-colour label, distance and button are usable only when either direction has an
+        ' active compensation mode.
+        ez.Enabled = hh OrElse hw
+        ed.Enabled = hh OrElse hw
+        eb.Enabled = hh OrElse hw
     End Sub
 End Class
