@@ -75,7 +75,7 @@ Public Class frmCapZahyo
             m_CalcStop = True
 
             If g_frmWindowSearch.nudCapZahyoLeft.Enabled = True Then
-                If g_frmWindowSearch.cbxCapZahyoMode.SelectedIndex = 2 Then
+                If g_frmWindowSearch.cbxCapZahyoMode.SelectedIndex = CAP_ZAHYO_MODE_ZET Then
                     ' Index 2 writes absolute screen coordinates. Any other index writes each edge
                     ' minus its own base field, e.g. g_Left 150 with m_BaseZahyoLeft 100 shows 50.
                     ' NumericUpDown.Value throws if the result is outside Minimum..Maximum.
@@ -102,7 +102,7 @@ Public Class frmCapZahyo
             m_CalcStop = True
 
             If g_frmWindowSearch.nudCapZahyoLeft.Enabled = True Then
-                If g_frmWindowSearch.cbxCapZahyoMode.SelectedIndex = 2 Then
+                If g_frmWindowSearch.cbxCapZahyoMode.SelectedIndex = CAP_ZAHYO_MODE_ZET Then
                     g_frmWindowSearch.nudCapZahyoLeft.Value = g_Left()
                     g_frmWindowSearch.nudCapZahyoTop.Value = g_Top()
                     g_frmWindowSearch.nudCapZahyoRight.Value = g_Left() + g_Width()

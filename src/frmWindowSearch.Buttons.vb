@@ -392,7 +392,7 @@ Partial Public Class frmWindowSearch
 
     Private Sub btnCapZahyoShow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCapZahyoShow.Click
 
-        If Me.cbxCapZahyoMode.SelectedIndex = 1 Then
+        If Me.cbxCapZahyoMode.SelectedIndex = CAP_ZAHYO_MODE_SOT Then
             Try
                 ' m_CalcStop is held True for the whole update and is reset in Finally on every
                 ' path, including exceptions.
@@ -530,15 +530,15 @@ Partial Public Class frmWindowSearch
             ' first item. Mode 1 offers both.
             Select Case Me.cbxCapZahyoMode.SelectedIndex
 
-                Case 0
+                Case CAP_ZAHYO_MODE_NOT
                     Me.cmnOpenCapZahyo.Enabled = False
                     Me.cmnOpenCapZahyo2.Enabled = False
                     Me.cmnClipboardCopy.Enabled = True
-                Case 1
+                Case CAP_ZAHYO_MODE_SOT
                     Me.cmnOpenCapZahyo.Enabled = True
                     Me.cmnOpenCapZahyo2.Enabled = True
                     Me.cmnClipboardCopy.Enabled = True
-                Case 2
+                Case CAP_ZAHYO_MODE_ZET
                     Me.cmnOpenCapZahyo.Enabled = True
                     Me.cmnOpenCapZahyo2.Enabled = False
                     Me.cmnClipboardCopy.Enabled = True
@@ -600,7 +600,7 @@ Partial Public Class frmWindowSearch
             ' NumericUpDown's Minimum or Maximum throws.
             Select Case Me.cbxCapZahyoMode.SelectedIndex
 
-                Case 1
+                Case CAP_ZAHYO_MODE_SOT
                     Me.nudCapZahyoLeft.Value = 0
                     Me.nudCapZahyoTop.Value = 0
                     Me.nudCapZahyoRight.Value = 0
@@ -610,7 +610,7 @@ Partial Public Class frmWindowSearch
                     g_frmCapZahyo.m_BaseZahyoRight = w_right
                     g_frmCapZahyo.m_BaseZahyoBottom = w_bottom
 
-                Case 2
+                Case CAP_ZAHYO_MODE_ZET
                     Me.nudCapZahyoLeft.Value = w_left
                     Me.nudCapZahyoTop.Value = w_top
                     Me.nudCapZahyoRight.Value = w_right

@@ -73,7 +73,7 @@ Partial Public Class frmWindowSearch
 
         With DirectCast(sender, ComboBox)
             Select Case .SelectedIndex
-                Case 0
+                Case CAP_ZAHYO_MODE_NOT
                     CapZahyoShowing(False)                              'キャプチャ座標枠を非表示にする
                     g_frmCapZahyo.Hide()                                'キャプチャ座標枠を非表示にする
                     btnCapZahyoShow.Enabled = False
@@ -89,7 +89,7 @@ Partial Public Class frmWindowSearch
                     nudCapZahyoRight.Enabled = False
                     nudCapZahyoBottom.Value = 0
                     nudCapZahyoBottom.Enabled = False
-                Case 1
+                Case CAP_ZAHYO_MODE_SOT
                     CapZahyoShowing(False)          'キャプチャ座標枠を非表示にする
                     g_frmCapZahyo.Hide()            'キャプチャ座標枠を非表示にする
                     btnCapZahyoShow.Enabled = False
@@ -119,7 +119,7 @@ Partial Public Class frmWindowSearch
                     nudCapZahyoRight.Enabled = True
                     nudCapZahyoBottom.Value = 0
                     nudCapZahyoBottom.Enabled = True
-                Case 2
+                Case CAP_ZAHYO_MODE_ZET
                     '領域座標
                     If (m_ModeBefore <> .SelectedIndex) Then
                         g_frmCapZahyo.g_SetBoundsPoint(50, 50, 150, 150)
@@ -297,7 +297,7 @@ Partial Public Class frmWindowSearch
                 '非表示→表示
                 btnCapZahyoHide.BackColor = g_frmCapZahyo.Panel1.BackColor
                 btnCapZahyoHide.ForeColor = Color.White
-                If (cbxCapZahyoMode.SelectedIndex = 1) Then
+                If (cbxCapZahyoMode.SelectedIndex = CAP_ZAHYO_MODE_SOT) Then
                     '既定設定の場合
                     gbxCapZahyo.BackColor = Color.FromArgb(&H81, &H81, &HC0)
                 Else
@@ -308,7 +308,7 @@ Partial Public Class frmWindowSearch
                 '表示→非表示
                 btnCapZahyoHide.BackColor = SystemColors.Control
                 btnCapZahyoHide.ForeColor = Color.Black
-                If (cbxCapZahyoMode.SelectedIndex = 1) Then
+                If (cbxCapZahyoMode.SelectedIndex = CAP_ZAHYO_MODE_SOT) Then
                     '既定設定の場合
                     gbxCapZahyo.BackColor = Color.FromArgb(&HC0, &HC0, &HFF)
                 Else

@@ -266,7 +266,7 @@ Partial Public Class frmWindowSearch
             Me.sbpCapCount.Text = String.Format("内キャプチャ対象:{0}件", myCapCount)
             Me.sbpStrCount.Text = String.Format("内引き伸ばし対象:{0}件", myStrCount)
             ' In mode 1 the show button needs at least one capture target.
-            If cbxCapZahyoMode.SelectedIndex = 1 Then btnCapZahyoShow.Enabled = myCapCount > 0
+            If cbxCapZahyoMode.SelectedIndex = CAP_ZAHYO_MODE_SOT Then btnCapZahyoShow.Enabled = myCapCount > 0
         Catch ex As Exception
             Me.lvWindow.ResumeLayout()
             Me.ResumeLayout()
@@ -385,23 +385,23 @@ Partial Public Class frmWindowSearch
         Select Case Pos
             Case "Left"
                 Select Case Me.cbxCapZahyoMode.SelectedIndex
-                    Case 1 : cur_left = g_frmCapZahyo.m_BaseZahyoLeft + Convert.ToInt32(Me.nudCapZahyoLeft.Value)
-                    Case 2 : cur_left = Convert.ToInt32(Me.nudCapZahyoLeft.Value)
+                    Case CAP_ZAHYO_MODE_SOT : cur_left = g_frmCapZahyo.m_BaseZahyoLeft + Convert.ToInt32(Me.nudCapZahyoLeft.Value)
+                    Case CAP_ZAHYO_MODE_ZET : cur_left = Convert.ToInt32(Me.nudCapZahyoLeft.Value)
                 End Select
             Case "Top"
                 Select Case Me.cbxCapZahyoMode.SelectedIndex
-                    Case 1 : cur_top = g_frmCapZahyo.m_BaseZahyoTop + Convert.ToInt32(Me.nudCapZahyoTop.Value)
-                    Case 2 : cur_top = Convert.ToInt32(Me.nudCapZahyoTop.Value)
+                    Case CAP_ZAHYO_MODE_SOT : cur_top = g_frmCapZahyo.m_BaseZahyoTop + Convert.ToInt32(Me.nudCapZahyoTop.Value)
+                    Case CAP_ZAHYO_MODE_ZET : cur_top = Convert.ToInt32(Me.nudCapZahyoTop.Value)
                 End Select
             Case "Right"
                 Select Case Me.cbxCapZahyoMode.SelectedIndex
-                    Case 1 : cur_right = g_frmCapZahyo.m_BaseZahyoRight + Convert.ToInt32(Me.nudCapZahyoRight.Value)
-                    Case 2 : cur_right = Convert.ToInt32(Me.nudCapZahyoRight.Value)
+                    Case CAP_ZAHYO_MODE_SOT : cur_right = g_frmCapZahyo.m_BaseZahyoRight + Convert.ToInt32(Me.nudCapZahyoRight.Value)
+                    Case CAP_ZAHYO_MODE_ZET : cur_right = Convert.ToInt32(Me.nudCapZahyoRight.Value)
                 End Select
             Case "Bottom"
                 Select Case Me.cbxCapZahyoMode.SelectedIndex
-                    Case 1 : cur_bottom = g_frmCapZahyo.m_BaseZahyoBottom + Convert.ToInt32(Me.nudCapZahyoBottom.Value)
-                    Case 2 : cur_bottom = Convert.ToInt32(Me.nudCapZahyoBottom.Value)
+                    Case CAP_ZAHYO_MODE_SOT : cur_bottom = g_frmCapZahyo.m_BaseZahyoBottom + Convert.ToInt32(Me.nudCapZahyoBottom.Value)
+                    Case CAP_ZAHYO_MODE_ZET : cur_bottom = Convert.ToInt32(Me.nudCapZahyoBottom.Value)
                 End Select
         End Select
 
@@ -500,9 +500,9 @@ Partial Public Class frmWindowSearch
         Me.nudCapZahyoBottom.Value = m_CapZahyoBottom
         ' Only absolute mode pushes the saved coordinates straight to the capture form.
         Select Case Me.cbxCapZahyoMode.SelectedIndex
-            Case 2
+            Case CAP_ZAHYO_MODE_ZET
                 g_frmCapZahyo.g_SetBoundsPoint(m_CapZahyoLeft, m_CapZahyoTop, m_CapZahyoRight, m_CapZahyoBottom)
-            Case 0, 1
+            Case CAP_ZAHYO_MODE_NOT, CAP_ZAHYO_MODE_SOT
         End Select
 
         ' ListView Clipboard Copy
@@ -577,7 +577,7 @@ Partial Public Class frmWindowSearch
             Me.btnCapZahyoHide.ForeColor = Color.Black
             ' Mode 1 gets a blue group box and the other modes get red, the same as the shown
             ' state.
-            If Me.cbxCapZahyoMode.SelectedIndex = 1 Then
+            If Me.cbxCapZahyoMode.SelectedIndex = CAP_ZAHYO_MODE_SOT Then
                 Me.gbxCapZahyo.BackColor = Color.FromArgb(&HC0, &HC0, &HFF)
             Else
                 Me.gbxCapZahyo.BackColor = Color.FromArgb(&HFF, &HC0, &HC0)
