@@ -209,9 +209,9 @@ Partial Public Class clsWindow
                     Else
                         ' Counts rect1 pixels within Euclidean RGB distance ed of ec. The alpha of
                         ' ec is ignored.
-                        Dim iDistaB As Integer = (CInt(iColB) - ReadByte(Pt, wLPos1 + 0))
-                        Dim iDistaG As Integer = (CInt(iColG) - ReadByte(Pt, wLPos1 + 1))
-                        Dim iDistaR As Integer = (CInt(iColR) - ReadByte(Pt, wLPos1 + 2))
+                        Dim iDistaB As Integer = (iColB - ReadByte(Pt, wLPos1 + 0))
+                        Dim iDistaG As Integer = (iColG - ReadByte(Pt, wLPos1 + 1))
+                        Dim iDistaR As Integer = (iColR - ReadByte(Pt, wLPos1 + 2))
                         If ed >= Math.Sqrt(iDistaR * iDistaR + iDistaG * iDistaG + iDistaB * iDistaB) Then
                             d += 1
                         End If
@@ -234,7 +234,7 @@ Partial Public Class clsWindow
 
             ' The log is 1-based: index 0 is never filled and m_peace_log_cnt is the last used
             ' index.
-            If CInt(m_peace_log_cnt) = 0 Then
+            If m_peace_log_cnt = 0 Then
                 '初回
                 curClear = True
             Else
